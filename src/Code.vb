@@ -1,0 +1,21 @@
+Imports Microsoft.Win32
+Imports System.Windows.Forms
+Imports System.IO.Ports
+Imports System.Media
+''' <summary>
+''' Stores the sound device name and, when a port name is given, opens that serial port.
+''' </summary>
+Public Class Code
+    Private _sounddevice As String = ""
+    Private _comm As New SerialPort()
+    Public Function Init(ByVal SoundDeviceName As String, ByVal CommName As String) As Boolean
+        _sounddevice = SoundDeviceName
+        'Must get port info here.
+        If CommName <> "" Then
+            _comm.PortName = CommName
+            If _comm.IsOpen = False Then
+                _comm.Open()
+            End If
+        End If
+    End Function
+End Class

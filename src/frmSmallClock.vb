@@ -1,0 +1,34 @@
+Public Class frmSmallClock
+
+    Private Sub frmSmallClock_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        Windows.SaveWindowPos(Me)
+        frmmain.SmallClockShowing = False
+        frmmain.ShowSmallClockToolStripMenuItem.Checked = False
+        Timer1.Dispose()
+    End Sub
+
+    Private Sub frmSmallClock_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Call Windows.GetWindowPos(Me)
+        frmmain.SmallClockShowing = True
+    End Sub
+
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        Dim mystr As String
+        Dim meminutes As Integer
+        Dim mesec As Integer
+        meminutes = frmmain.TimeToId \ 60
+        mesec = Convert.ToInt32(frmmain.TimeToId) Mod 60
+        ' Mod keeps the sign of TimeToId, so an overdue count (-5 gives -5) shows 00 seconds.
+        If mesec < 0 Then mesec = 0
+        mystr = Format(meminutes, "00") & ":" & Format(mesec, "00")
+        lblClock.Text = mystr
+    End Sub
+
+    ''' <summary>
+    ''' Despite the name, this handles DoubleClick; it only sets ManualSend for the main window to
+    ''' act on.
+    ''' </summary>
+    Private Sub lblClock_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblClock.DoubleClick
+        frmmain.ManualSend = True
+    End Sub
+End Class
