@@ -156,7 +156,7 @@ Partial Public Class frmmain
         End If
 
         Try
-            If IO.File.Exists(IO.Path.GetFullPath(Environment.SystemDirectory) & "\MSSMixer100.ocx") Then
+            If Environment.SystemDirectory = "" OrElse IO.File.Exists(IO.Path.GetFullPath(Environment.SystemDirectory) & "\MSSMixer100.ocx") Then
                 OutputMixer = New MSSMixer100.MSSMixerCtrl
                 GoTo GotMixerControl
             Else

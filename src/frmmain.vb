@@ -115,6 +115,10 @@ Partial Public Class frmmain
     Public RadioModel As String
     Public SerialPortShowing As Boolean
     Public Shared TxByte As Boolean
+    ''' <summary>
+    ''' The transmit state seen at the previous poll.
+    ''' </summary>
+    Private f As Boolean
     Public LicenseGood As Boolean = False
     Public SmallClockShowing As Boolean = False
     Public SoundCardShowing As Boolean = False

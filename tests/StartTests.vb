@@ -1,0 +1,24 @@
+Public Class StartTests
+
+    <Fact>
+    Public Sub MainWindowOpensBehindTheTrialNagAndCloses()
+        Dim Program As New ProgramUnderTest()
+        Assert.Equal(1, Program.NagsShown)
+        Assert.EndsWith("(Evaluation Copy)", Program.OnUi(Function() Program.Main.Text))
+        Program.Dispose()
+        Assert.Equal(2, Program.NagsShown)
+        Assert.Empty(Program.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub VerifyKeyRefusesAKeyMadeForAnotherMachine()
+        Dim Hash As Byte() = New Security.Cryptography.MD5CryptoServiceProvider().ComputeHash(Text.Encoding.ASCII.GetBytes(Application.ProductName & "0A1B2C3D4E5F"))
+        SaveSetting(Application.ProductName, "License", "License", BitConverter.ToString(Hash).Replace("-", "").Substring(0, 20))
+        Try
+            Assert.False(MelroRix.License.VerifyKey())
+        Finally
+            DeleteSetting(Application.ProductName, "License", "License")
+        End Try
+    End Sub
+
+End Class
