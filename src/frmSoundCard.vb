@@ -214,7 +214,7 @@ Public Class frmSoundCard
 
     Private Sub cmbSoundDevice_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbSoundDevice.SelectedIndexChanged
         ' The choice is saved even while loading, before the FormLoading check.
-        SaveSetting(Application.ProductName, "SoundCard", "Playback", cmbSoundDevice.SelectedItem)
+        SaveSetting(Application.ProductName, "SoundCard", "PlayBack", cmbSoundDevice.SelectedItem)
         If FormLoading Then Return
         Try
             ' Controls are reread only when the devices were created. After an exception, the old

@@ -30,12 +30,13 @@ Partial Public Class frmmain
 
     ''' <summary>
     ''' Also handling ValueChanged lets a value set in code, not only a user scroll, update
-    ''' WordPerMinute.
+    ''' WordPerMinute. Saving waits for frmmain_Load to set isRunning, since the designer's initial
+    ''' value raises ValueChanged too and would overwrite the saved speed.
     ''' </summary>
     Private Sub sldWpm_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles sldWpm.Scroll, sldWpm.ValueChanged
         WordPerMinute = sldWpm.Value
         lblWpm.Text = sldWpm.Value.ToString & " WPM"
-        SaveSetting(MyProductName, CwSettings, "WPM", (sldWpm.Value))
+        If isRunning Then SaveSetting(MyProductName, CwSettings, "WPM", (sldWpm.Value))
     End Sub
 
     Private Sub sldDutyTime_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles sldDutyTime.Scroll
@@ -181,7 +182,7 @@ GotMixerControl:
 
         myMixerState = OutputMixer.GetMixerState(Sc)
         OutputMixer.SetMixerState(GetSetting(MyProductName, "SoundCard", "WaveMixer", myMixerState))
-        SaveSetting(MyProductName, "SoundCard", "OrignalWave", myMixerState)
+        SaveSetting(MyProductName, "SoundCard", "OriginalWave", myMixerState)
 
         Return True
     End Function

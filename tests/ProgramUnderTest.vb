@@ -3,18 +3,29 @@
 ''' <summary>
 ''' Runs the program's main form, its default instance, on a UI thread of its own as the program
 ''' does, and answers its dialogs as a user would: the trial nag by its Continue button (Button1),
-''' a message box by closing it, after keeping its text in Messages.
+''' a message box by closing it, after keeping its text in Messages, and the program's other
+''' dialogs by their OK or Close button, after keeping their names in Dialogs. What the stand-in
+''' sound card prints is kept in Output.
 ''' </summary>
 Public Class ProgramUnderTest
     Implements IDisposable
+    ''' <summary>The program's settings name, its product; Application.ProductName names the caller's.</summary>
+    Public Shared ReadOnly App As String = GetType(MelroRix.frmmain).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyProductAttribute), False).Cast(Of Reflection.AssemblyProductAttribute).Single().Product
     Public Main As MelroRix.frmmain
     Public NagsShown As Integer
     Public ReadOnly Messages As New Concurrent.ConcurrentQueue(Of String)
+    Public ReadOnly Dialogs As New Concurrent.ConcurrentQueue(Of String)
+    ''' <summary>When set, the tray warning is answered with its "don't show again" box ticked.</summary>
+    Public StopTrayWarning As Boolean
+    Private ReadOnly Output As New IO.StringWriter
     Private ReadOnly UiThread As New Thread(AddressOf RunUi)
     Private ReadOnly Shown As New ManualResetEvent(False)
 
     Public Sub New(Optional ByVal PrimaryPort As String = "No Comm")
-        SaveSetting(Application.ProductName, "SerialPort", "PrimaryPort", PrimaryPort)
+        ' Saved first, so that the console port /dev/ttyS0 is never opened.
+        SaveSetting(App, "SerialPort", "PrimaryPort", PrimaryPort)
+        Assert.Equal(PrimaryPort, GetSetting(App, "SerialPort", "PrimaryPort"))
+        Console.SetOut(IO.TextWriter.Synchronized(Output))
         UiThread.SetApartmentState(ApartmentState.STA)
         UiThread.Start()
         Assert.True(Shown.WaitOne(60000), "the main window did not open")
@@ -38,6 +49,10 @@ Public Class ProgramUnderTest
             ElseIf Dialog.GetType().Name = "MessageBoxForm" AndAlso Dialog.Visible Then
                 Messages.Enqueue(Dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Dialog))
                 Dialog.BeginInvoke(New Action(AddressOf Dialog.Close))
+            ElseIf Dialog.Modal AndAlso Dialog.AcceptButton IsNot Nothing Then
+                Dialogs.Enqueue(Dialog.Name)
+                If StopTrayWarning AndAlso TypeOf Dialog Is MelroRix.frmTrayWarning Then DirectCast(Dialog, MelroRix.frmTrayWarning).chkDontShow.Checked = True
+                Dialog.AcceptButton.PerformClick()
             End If
         Next
     End Sub
@@ -51,6 +66,36 @@ Public Class ProgramUnderTest
         Main.Invoke(Code)
     End Sub
 
+    ''' <summary>
+    ''' The stand-in sound card's key-downs so far, each as the milliseconds since Play at which the
+    ''' volume went up and then down again.
+    ''' </summary>
+    Public Function KeyDowns() As List(Of (Down As Long, Up As Long))
+        Dim Lines = Output.ToString().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(Line) Line.StartsWith("DirectSound volume")).ToList()
+        Dim Keying As New List(Of (Down As Long, Up As Long))
+        For Index = 0 To Lines.Count - 2
+            If Lines(Index).StartsWith("DirectSound volume 0 ") Then Keying.Add((Milliseconds(Lines(Index)), Milliseconds(Lines(Index + 1))))
+        Next
+        Return Keying
+    End Function
+
+    Private Shared Function Milliseconds(ByVal Line As String) As Long
+        Return CLng(Line.Split(" "c)(4))
+    End Function
+
+    ''' <summary>Moves a slider as a user's scroll does: the new value, then its Scroll event.</summary>
+    Public Sub Scroll(ByVal Slider As TrackBar, ByVal Value As Integer)
+        OnUi(Sub()
+                 Slider.Value = Value
+                 Raise(Slider, "OnScroll")
+             End Sub)
+    End Sub
+
+    ''' <summary>Raises a control's event through its protected On... method, as Windows Forms does.</summary>
+    Public Shared Sub Raise(ByVal Target As Object, ByVal OnEvent As String)
+        Target.GetType().GetMethod(OnEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>Waits up to the timeout for the condition, checked every 50 ms.</summary>
     Public Shared Function WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal Milliseconds As Integer = 10000) As Boolean
         Dim Clock As Stopwatch = Stopwatch.StartNew()
@@ -61,9 +106,16 @@ Public Class ProgramUnderTest
         Return True
     End Function
 
-    ''' <summary>Closes the main window as File, Exit does, and waits for the program to end.</summary>
+    ''' <summary>
+    ''' Closes the main window as File, Exit does, and waits for the program to end, its worker
+    ''' threads included, since the next program shares their Shared fields.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         If UiThread.IsAlive Then Main.BeginInvoke(New Action(AddressOf Main.Close))
         Assert.True(UiThread.Join(60000), "the program did not end")
+        For Each Worker In {"ClockThread", "SendOutCodeThread", "ThreadPollRadio", "ThreadPollCatPort"}
+            Dim Running As Thread = GetType(MelroRix.frmmain).GetField(Worker, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main)
+            Assert.True(Running.Join(60000), Worker & " did not end")
+        Next
     End Sub
 End Class

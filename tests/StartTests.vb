@@ -12,12 +12,12 @@ Public Class StartTests
 
     <Fact>
     Public Sub VerifyKeyRefusesAKeyMadeForAnotherMachine()
-        Dim Hash As Byte() = New Security.Cryptography.MD5CryptoServiceProvider().ComputeHash(Text.Encoding.ASCII.GetBytes(Application.ProductName & "0A1B2C3D4E5F"))
-        SaveSetting(Application.ProductName, "License", "License", BitConverter.ToString(Hash).Replace("-", "").Substring(0, 20))
+        Dim Hash As Byte() = New Security.Cryptography.MD5CryptoServiceProvider().ComputeHash(Text.Encoding.ASCII.GetBytes(ProgramUnderTest.App & "0A1B2C3D4E5F"))
+        SaveSetting(ProgramUnderTest.App, "License", "License", BitConverter.ToString(Hash).Replace("-", "").Substring(0, 20))
         Try
             Assert.False(MelroRix.License.VerifyKey())
         Finally
-            DeleteSetting(Application.ProductName, "License", "License")
+            DeleteSetting(ProgramUnderTest.App, "License", "License")
         End Try
     End Sub
 
