@@ -11,12 +11,30 @@ Namespace Global.MSSMixer100
         Private ReadOnly ControlTypes As Short() = {133, 453}
         ''' <summary>Values(line, control, channel); volumes run 0 to 65535, mutes 0 or 1.</summary>
         Private ReadOnly Values(,,) As Integer = {{{49151, 49151}, {0, 0}}, {{49151, 49151}, {0, 0}}}
-        Private ReadOnly NewValues(1) As Integer
+        Private ReadOnly NewValues(1) As Integer?
 
+        Private _sourceNumber, _controlNumber As Short
         Public Property MixerNumber As Short
         Public Property DestNumber As Short
+
+        ''' <summary>A line or control number that is not there is ignored, as the control does.</summary>
         Public Property SourceNumber As Short
+            Get
+                Return _sourceNumber
+            End Get
+            Set(ByVal value As Short)
+                If value >= 0 And value < NSources Then _sourceNumber = value
+            End Set
+        End Property
+
         Public Property ControlNumber As Short
+            Get
+                Return _controlNumber
+            End Get
+            Set(ByVal value As Short)
+                If value >= 0 And value < NControls Then _controlNumber = value
+            End Set
+        End Property
 
         Public ReadOnly Property NMixers As Short = 1
         Public ReadOnly Property MixerName As String = "Stand-in Sound Card"
@@ -39,7 +57,8 @@ Namespace Global.MSSMixer100
 
         Public Sub CommitNewControlValue()
             For channel = 0 To 1
-                Values(SourceNumber, ControlNumber, channel) = NewValues(channel)
+                If NewValues(channel).HasValue Then Values(SourceNumber, ControlNumber, channel) = NewValues(channel).Value
+                NewValues(channel) = Nothing
             Next
         End Sub
 

@@ -4,7 +4,7 @@
 ''' Runs the program's main form, its default instance, on a UI thread of its own as the program
 ''' does, and answers its dialogs as a user would: the trial nag by its Continue button (Button1),
 ''' a message box by closing it, after keeping its text in Messages, and the program's other
-''' dialogs by their OK or Close button, after keeping their names in Dialogs. What the stand-in
+''' dialogs by their OK or Close button, after keeping their names and texts in Dialogs. What the stand-in
 ''' sound card prints is kept in Output.
 ''' </summary>
 Public Class ProgramUnderTest
@@ -18,6 +18,8 @@ Public Class ProgramUnderTest
     ''' <summary>When set, the tray warning is answered with its "don't show again" box ticked.</summary>
     Public StopTrayWarning As Boolean
     Private ReadOnly Output As New IO.StringWriter
+    ''' <summary>The dialogs on screen, with the ticks they have been seen there.</summary>
+    Private ReadOnly Answered As New Dictionary(Of Form, Integer)
     Private ReadOnly UiThread As New Thread(AddressOf RunUi)
     Private ReadOnly Shown As New ManualResetEvent(False)
 
@@ -41,18 +43,35 @@ Public Class ProgramUnderTest
         Answerer.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' Answers a dialog from the tick after it is first seen, once its modal loop runs, and again
+    ''' at each tick while it stays open; each showing is counted once. A dialog whose modal loop
+    ''' missed its close (a race in Mono's Windows Forms) is hidden after two seconds.
+    ''' </summary>
     Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
-        For Each Dialog As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If TypeOf Dialog Is MelroRix.frmNag AndAlso Dialog.Visible Then
-                NagsShown += 1
+        For Each Dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(Open) Open.Visible AndAlso Open.Modal).ToList()
+            If Not Answered.ContainsKey(Dialog) Then
+                Answered(Dialog) = 0
+                AddHandler Dialog.VisibleChanged, Sub() If Not Dialog.Visible Then Answered.Remove(Dialog)
+                If TypeOf Dialog Is MelroRix.frmNag Then
+                    NagsShown += 1
+                ElseIf Dialog.GetType().Name = "MessageBoxForm" Then
+                    Messages.Enqueue(Dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Dialog))
+                Else
+                    Dialogs.Enqueue(Dialog.Name & ": " & String.Join(" ", From Control In Dialog.Controls.Cast(Of Control)() Where Not TypeOf Control Is ButtonBase Select Control.Text))
+                End If
+                Continue For
+            End If
+            Answered(Dialog) += 1
+            If Answered(Dialog) > 20 Then
+                Dialog.Visible = False
+            ElseIf TypeOf Dialog Is MelroRix.frmNag Then
                 DirectCast(Dialog, MelroRix.frmNag).Button1.PerformClick()
-            ElseIf Dialog.GetType().Name = "MessageBoxForm" AndAlso Dialog.Visible Then
-                Messages.Enqueue(Dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Dialog))
-                Dialog.BeginInvoke(New Action(AddressOf Dialog.Close))
-            ElseIf Dialog.Modal AndAlso Dialog.AcceptButton IsNot Nothing Then
-                Dialogs.Enqueue(Dialog.Name)
+            ElseIf Dialog.AcceptButton IsNot Nothing Then
                 If StopTrayWarning AndAlso TypeOf Dialog Is MelroRix.frmTrayWarning Then DirectCast(Dialog, MelroRix.frmTrayWarning).chkDontShow.Checked = True
                 Dialog.AcceptButton.PerformClick()
+            Else
+                Dialog.Close()
             End If
         Next
     End Sub
@@ -111,8 +130,11 @@ Public Class ProgramUnderTest
     ''' threads included, since the next program shares their Shared fields.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        If UiThread.IsAlive Then Main.BeginInvoke(New Action(AddressOf Main.Close))
-        Assert.True(UiThread.Join(60000), "the program did not end")
+        Try
+            Main.BeginInvoke(New Action(AddressOf Main.Close))
+        Catch Closed As InvalidOperationException
+        End Try
+        Assert.True(UiThread.Join(20000), "the program did not end")
         For Each Worker In {"ClockThread", "SendOutCodeThread", "ThreadPollRadio", "ThreadPollCatPort"}
             Dim Running As Thread = GetType(MelroRix.frmmain).GetField(Worker, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main)
             Assert.True(Running.Join(60000), Worker & " did not end")

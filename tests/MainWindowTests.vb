@@ -1,0 +1,112 @@
+''' <summary>The main window's other jobs: small clock, tray, sound card, About, errors, positions.</summary>
+Public Class MainWindowTests
+    Private Shared ReadOnly App As String = ProgramUnderTest.App
+
+    Public Sub New()
+        CwIdentifierTests.DeleteSettings("Windows")
+    End Sub
+
+    Private Shared Function OpenForm(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().SingleOrDefault()
+    End Function
+
+    <Fact>
+    Public Sub SmallClockShowsTheCountAndComesBackAtTheNextStart()
+        Using Program As New ProgramUnderTest()
+            Program.OnUi(Sub() Program.Main.ShowSmallClockToolStripMenuItem.PerformClick())
+            Assert.True(ProgramUnderTest.WaitFor(Function() Program.OnUi(Function() OpenForm(Of MelroRix.frmSmallClock)().lblClock.Text = Program.Main.lblTimeToId.Text.Substring(13))))
+        End Using
+        Using Program As New ProgramUnderTest()
+            Assert.True(Program.OnUi(Function() OpenForm(Of MelroRix.frmSmallClock)() IsNot Nothing AndAlso Program.Main.ShowSmallClockToolStripMenuItem1.Checked))
+            Program.OnUi(Sub() Program.Main.ShowSmallClockToolStripMenuItem.PerformClick())
+            Assert.Null(Program.OnUi(Function() OpenForm(Of MelroRix.frmSmallClock)()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RunInTrayHidesTheWindowOnCloseUntilClosedFromTheTrayMenu()
+        Dim Program As New ProgramUnderTest()
+        Dim Main As MelroRix.frmmain = Program.Main
+        Program.OnUi(Sub() Main.RunInTrayToolStripMenuItem.PerformClick())
+        Assert.True(Program.OnUi(Function() Main.NotifyIcon1.Visible))
+        ' The warning shows at each close until the user ticks its box, at the second.
+        For Close = 1 To 3
+            Dim Warnings As Integer = Program.Dialogs.Count
+            Program.StopTrayWarning = (Close = 2)
+            Program.OnUi(Sub() Main.Close())
+            Assert.Equal(Close <= 2, Program.Dialogs.Count > Warnings)
+            Assert.False(Program.OnUi(Function() Main.Visible))
+            Program.OnUi(Sub() Main.RestoreToolStripMenuItem.PerformClick())
+            Assert.True(Program.OnUi(Function() Main.Visible))
+        Next
+        Assert.All(Program.Dialogs, Sub(Dialog) Assert.StartsWith("frmTrayWarning", Dialog))
+        Program.OnUi(Sub() Main.RunInTrayToolStripMenuItem.PerformClick())
+        Program.OnUi(Sub() Main.CloseToolStripMenuItem.PerformClick())
+        Program.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub SoundCardLevelsChangeTheMixerComeBackAtTheNextStartAndExitRestoresTheMixer()
+        Dim Original, Changed As String
+        Dim Mixer As MSSMixer100.MSSMixerCtrl
+        Dim Err As Integer
+        CwIdentifierTests.DeleteSettings("SoundCard")
+        Using Program As New ProgramUnderTest()
+            Mixer = Program.Main.OutputMixer
+            Original = Mixer.GetMixerState(0)
+            Program.OnUi(Sub() Program.Main.SoundCardLevelsToolStripMenuItem.PerformClick())
+            Dim Card As MelroRix.frmSoundCard = Program.OnUi(Function() OpenForm(Of MelroRix.frmSoundCard)())
+            Assert.Equal({"Speakers (Stand-in Sound Card)"}, Program.OnUi(Function() Card.cmbSoundDevice.Items.Cast(Of String).ToArray()))
+            Program.Scroll(Card.sldMasterVolume, 30)
+            Program.Scroll(Card.sldWaveVolume, 40)
+            Program.OnUi(Sub() Card.chkWaveMute.Checked = True)
+            Changed = Mixer.GetMixerState(0)
+            Assert.NotEqual(Original, Changed)
+            Program.OnUi(Sub() Card.Button1.PerformClick())
+        End Using
+        Assert.Equal(Original, Mixer.GetMixerState(0))
+        Using Program As New ProgramUnderTest()
+            Assert.Equal(Changed, Program.Main.OutputMixer.GetMixerState(0))
+            If My.Computer.Info.OSVersion.StartsWith("6") Then Assert.Equal(30, MelroRix.Vistadll.GetMasterVolume(Err))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AboutAndTheExceptionDialogShowTheirText()
+        Using Program As New ProgramUnderTest()
+            Program.OnUi(Sub() Program.Main.AboutToolStripMenuItem.PerformClick())
+            Dim Failure As New InvalidOperationException("a failure no one caught")
+            Program.OnUi(Sub() GetType(ApplicationServices.WindowsFormsApplicationBase).GetMethod("OnUnhandledException", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MelroRix.My.MyProject.Application, {New ApplicationServices.UnhandledExceptionEventArgs(True, Failure)}))
+            Assert.Equal({"frmAbout: MelroRix Version 2.0.0", "frmException: " & Failure.ToString()}, Program.Dialogs)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WindowPositionComesBackAtTheNextStart()
+        Using Program As New ProgramUnderTest()
+            Program.OnUi(Sub() Program.Main.Location = New Drawing.Point(140, 90))
+        End Using
+        Using Program As New ProgramUnderTest()
+            Assert.Equal(New Drawing.Point(140, 90), Program.OnUi(Function() Program.Main.Location))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASecondStartHandsOverToTheRunningProgram()
+        Dim Start As New ProcessStartInfo("mono", "MelroRix.exe") With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
+        SaveSetting(App, "SerialPort", "PrimaryPort", "No Comm")
+        Using Running As Process = Process.Start(Start)
+            Try
+                Thread.Sleep(10000)
+                Using Second As Process = Process.Start(Start)
+                    Assert.True(Second.WaitForExit(20000))
+                    Assert.Equal(0, Second.ExitCode)
+                End Using
+                Assert.False(Running.HasExited)
+            Finally
+                Running.Kill()
+            End Try
+        End Using
+    End Sub
+
+End Class
