@@ -441,7 +441,7 @@ Partial Public Class frmmain
 
     Private Sub VerifyThread_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles VerifyThread.DoWork
         Dim sqlConnection As New OleDb.OleDbConnection
-        Dim OLED_Connect As Data.OleDb.OleDbDataAdapter
+        Dim OLED_Connect As OleDb.OleDbDataAdapter
         Dim downloadLink As String
 
         Dim aryds As New DataSet

@@ -4,7 +4,8 @@
 ''' Runs the program's main form, its default instance, on a UI thread of its own as the program
 ''' does, and answers its dialogs as a user would: the trial nag by its Continue button (Button1),
 ''' a message box by closing it, after keeping its text in Messages, and the program's other
-''' dialogs by their OK or Close button, after keeping their names and texts in Dialogs. What the stand-in
+''' dialogs but the licence manager by their OK or Close button, after keeping their names and
+''' texts in Dialogs. What the stand-in
 ''' sound card prints is kept in Output.
 ''' </summary>
 Public Class ProgramUnderTest
@@ -49,7 +50,7 @@ Public Class ProgramUnderTest
     ''' missed its close (a race in Mono's Windows Forms) is hidden after two seconds.
     ''' </summary>
     Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
-        For Each Dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(Open) Open.Visible AndAlso Open.Modal).ToList()
+        For Each Dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(Open) Open.Visible AndAlso Open.Modal AndAlso Not TypeOf Open Is MelroRix.frmLicenseManager).ToList()
             If Not Answered.ContainsKey(Dialog) Then
                 Answered(Dialog) = 0
                 AddHandler Dialog.VisibleChanged, Sub() If Not Dialog.Visible Then Answered.Remove(Dialog)
@@ -111,8 +112,8 @@ Public Class ProgramUnderTest
     End Sub
 
     ''' <summary>Raises a control's event through its protected On... method, as Windows Forms does.</summary>
-    Public Shared Sub Raise(ByVal Target As Object, ByVal OnEvent As String)
-        Target.GetType().GetMethod(OnEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
+    Public Shared Sub Raise(ByVal Target As Object, ByVal OnEvent As String, Optional ByVal Args As EventArgs = Nothing)
+        Target.GetType().GetMethod(OnEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {If(Args, EventArgs.Empty)})
     End Sub
 
     ''' <summary>Waits up to the timeout for the condition, checked every 50 ms.</summary>
