@@ -1,0 +1,63 @@
+''' <summary>
+''' Help, Check for Updates, against the stand-in update server that the http_proxy setting
+''' points the program's own addresses at.
+''' </summary>
+Public Class UpdateTests
+    Private Const Proxy As String = "http://127.0.0.1:18431/"
+
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("http_proxy", Proxy)
+    End Sub
+
+    ''' <summary>Starts the stand-in server on the proxy's port, serving the given folder.</summary>
+    Private Shared Function StartServer(ByVal Folder As String) As Process
+        Dim Server As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/UpdateServer/bin/Debug/net48/UpdateServer.exe"))
+        Dim Started As Process = Process.Start(New ProcessStartInfo("mono", """" & Server & """ 18431 """ & Folder & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Started.StandardOutput.ReadLine()
+        Return Started
+    End Function
+
+    Private Shared Function CheckForUpdates() As String
+        Using Program As New ProgramUnderTest()
+            Program.OnUi(Sub() Program.Main.CheckForUpdatesToolStripMenuItem.PerformClick())
+            Return Program.Messages.Single()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub NoServerGivesItsMessageAndTheSameVersionIsUpToDate()
+        Assert.Equal("Error Obtaining Version from Web", CheckForUpdates())
+        Dim Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName
+        IO.File.WriteAllText(IO.Path.Combine(Folder, "iderversion.txt"), "2.0.0,http://www.vendor.example/ider2012/RenriRexCwIdentV2.0.0.exe")
+        Using Server As Process = StartServer(Folder)
+            Try
+                Assert.Equal("Your software is up to date.", CheckForUpdates())
+            Finally
+                Server.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ANewerVersionIsDownloadedHandedOnAndTheProgramExits()
+        Dim Home As String = Nothing
+        Using Server As Process = StartServer(IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/UpdateServer/files")))
+            Try
+                Using Program As Process = StartTests.StartInOwnHome(Home)
+                    StartTests.ClickButton("Continue")
+                    ' Help, then Check for Updates..., at their places in the main window.
+                    Dim Main As String = StartTests.FindWindow("Evaluation Copy")
+                    Process.Start("xdotool", "mousemove --window " & Main & " 160 15 click 1").WaitForExit()
+                    Thread.Sleep(1000)
+                    Process.Start("xdotool", "mousemove --window " & Main & " 248 113 click 1").WaitForExit()
+                    StartTests.ClickButton("Yes")
+                    Assert.True(Program.WaitForExit(20000))
+                End Using
+            Finally
+                Server.Kill()
+            End Try
+        End Using
+        Assert.Equal("Stand-in for the setup program of version 2.0.1." & vbLf, IO.File.ReadAllText(IO.Path.Combine(Home, "Downloads", "RenriRexCwIdentV2.0.1.exe")))
+    End Sub
+
+End Class
