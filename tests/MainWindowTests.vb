@@ -1,6 +1,5 @@
 ''' <summary>The main window's other jobs: small clock, tray, sound card, About, errors, positions.</summary>
 Public Class MainWindowTests
-    Private Shared ReadOnly App As String = ProgramUnderTest.App
 
     Public Sub New()
         CwIdentifierTests.DeleteSettings("Windows")
@@ -93,19 +92,13 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub ASecondStartHandsOverToTheRunningProgram()
-        Dim Start As New ProcessStartInfo("mono", "MelroRix.exe") With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
-        SaveSetting(App, "SerialPort", "PrimaryPort", "No Comm")
-        Using Running As Process = Process.Start(Start)
-            Try
-                Thread.Sleep(10000)
-                Using Second As Process = Process.Start(Start)
-                    Assert.True(Second.WaitForExit(20000))
-                    Assert.Equal(0, Second.ExitCode)
-                End Using
-                Assert.False(Running.HasExited)
-            Finally
-                Running.Kill()
-            End Try
+        Using Screen As New OwnScreen()
+            Dim Running As Process = Screen.StartProgram()
+            Screen.FindWindow("^Continue$")
+            Dim Second As Process = Screen.StartProgram()
+            Assert.True(Second.WaitForExit(20000))
+            Assert.Equal(0, Second.ExitCode)
+            Assert.False(Running.HasExited)
         End Using
     End Sub
 

@@ -40,24 +40,22 @@ Public Class UpdateTests
 
     <Fact>
     Public Sub ANewerVersionIsDownloadedHandedOnAndTheProgramExits()
-        Dim Home As String = Nothing
-        Using Server As Process = StartServer(IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/UpdateServer/files")))
+        Using Screen As New OwnScreen(), Server As Process = StartServer(IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/UpdateServer/files")))
             Try
-                Using Program As Process = StartTests.StartInOwnHome(Home)
-                    StartTests.ClickButton("Continue")
-                    ' Help, then Check for Updates..., at their places in the main window.
-                    Dim Main As String = StartTests.FindWindow("Evaluation Copy")
-                    Process.Start("xdotool", "mousemove --window " & Main & " 160 15 click 1").WaitForExit()
-                    Thread.Sleep(1000)
-                    Process.Start("xdotool", "mousemove --window " & Main & " 248 113 click 1").WaitForExit()
-                    StartTests.ClickButton("Yes")
-                    Assert.True(Program.WaitForExit(20000))
-                End Using
+                Dim Program As Process = Screen.StartProgram()
+                Screen.ClickButton("Continue")
+                ' Help, then Check for Updates..., at their places in the main window.
+                Dim Main As String = Screen.FindWindow("Evaluation Copy")
+                Screen.Click(Main, 160, 15)
+                Thread.Sleep(1000)
+                Screen.Click(Main, 248, 113)
+                Screen.ClickButton("Yes")
+                Assert.True(Program.WaitForExit(20000))
             Finally
                 Server.Kill()
             End Try
+            Assert.Equal("Stand-in for the setup program of version 2.0.1." & vbLf, IO.File.ReadAllText(IO.Path.Combine(Screen.Home, "Downloads", "RenriRexCwIdentV2.0.1.exe")))
         End Using
-        Assert.Equal("Stand-in for the setup program of version 2.0.1." & vbLf, IO.File.ReadAllText(IO.Path.Combine(Home, "Downloads", "RenriRexCwIdentV2.0.1.exe")))
     End Sub
 
 End Class
