@@ -1,0 +1,169 @@
+Imports System.IO.Ports
+Imports System.Text
+Imports System.Threading
+
+''' <summary>
+''' Stand-in for a radio on the end of a serial cable. Started with a model name from the Serial
+''' Port dialog's list, the port the program will open and the other end's name, it makes the pty
+''' pair (stubs/cable/pair) and simulates one radio: VFO A and B, mode and transmit state. It
+''' answers the text CAT family (Kenwood, Yaesu, Elecraft, Flex) and Icom CI-V in the forms the
+''' program reads; it transmits while its RTS or DTR input is raised or a CAT command keys it, and
+''' "tx" and "rx" on its standard input key it as a microphone does, raising its RTS and DTR (the
+''' program's CTS and DSR). It prints each command it gets and each change of state.
+''' Usage: Radio MODEL PORT END [CIV-ADDRESS-HEX]; run it and the program with LD_PRELOAD naming
+''' libmodemlines.so (the cable stand-in, built beside it).
+''' </summary>
+Module Program
+    Private Model As String
+    Private Civ As Byte
+    Private ReadOnly Vfos As Long() = {14070000, 7040000}
+    Private Vfo As Integer
+    Private Mode As Integer = 1 ' 0 LSB, 1 USB, 3 CW
+    Private CatTx, MicTx, LineTx As Boolean
+    Private Port As SerialPort
+    Private ReadOnly Lock As New Object
+
+    Sub Main(ByVal Args As String())
+        Model = Args(0).ToUpper()
+        Civ = If(Args.Length > 3, Convert.ToByte(Args(3), 16), CByte(&H76))
+        Dim Pair As Process = Process.Start(New ProcessStartInfo(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../cable/pair"), Args(1) & " " & Args(2)) With {.UseShellExecute = False})
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not Pair.HasExited Then Pair.Kill()
+        While Not IO.File.Exists(Args(2))
+            Thread.Sleep(100)
+        End While
+        Thread.Sleep(300)
+        Port = New SerialPort(Args(2)) With {.Encoding = Encoding.ASCII, .ReadTimeout = SerialPort.InfiniteTimeout}
+        Port.Open()
+        Console.WriteLine(Model & " on " & Args(1) & " (" & Args(2) & "), VFO A " & Vfos(0) & ", mode " & Mode)
+        Dim Microphone As New Thread(AddressOf ReadOperator) With {.IsBackground = True}
+        Microphone.Start()
+        Dim Lines As New Thread(AddressOf WatchLines) With {.IsBackground = True}
+        Lines.Start()
+        Dim Text As New StringBuilder
+        Dim Frame As New List(Of Byte)
+        Do
+            Dim Value As Integer = Port.ReadByte()
+            If Model.StartsWith("IC") Then
+                Frame.Add(CByte(Value))
+                If Value = &HFD Then
+                    Answer(Frame.ToArray())
+                    Frame.Clear()
+                End If
+            ElseIf Value = AscW(";"c) Then
+                Answer(Text.ToString())
+                Text.Clear()
+            Else
+                Text.Append(ChrW(Value))
+            End If
+        Loop
+    End Sub
+
+    Private ReadOnly Property Transmitting As Boolean
+        Get
+            Return CatTx Or MicTx Or LineTx
+        End Get
+    End Property
+
+    Private Sub SetState(ByRef State As Boolean, ByVal Value As Boolean, ByVal What As String)
+        SyncLock Lock
+            Dim Before As Boolean = Transmitting
+            State = Value
+            If Transmitting <> Before Then Console.WriteLine(If(Transmitting, "TX", "RX") & " (" & What & ")")
+        End SyncLock
+    End Sub
+
+    Private Sub ReadOperator()
+        Do
+            Dim Line As String = Console.ReadLine()
+            If Line Is Nothing Then Exit Do
+            If Line.Trim() = "tx" Or Line.Trim() = "rx" Then
+                Port.RtsEnable = Line.Trim() = "tx"
+                Port.DtrEnable = Line.Trim() = "tx"
+                SetState(MicTx, Line.Trim() = "tx", "microphone")
+            End If
+        Loop
+    End Sub
+
+    Private Sub WatchLines()
+        Do
+            SetState(LineTx, Port.CtsHolding Or Port.DsrHolding, "RTS/DTR input")
+            Thread.Sleep(10)
+        Loop
+    End Sub
+
+    Private Function Digits(ByVal Frequency As Long) As String
+        Return Frequency.ToString().PadLeft(If(Model.Contains("KENWD") Or Model.Contains("ELECRAFT") Or Model.Contains("FLEX"), 11, 8), "0"c)
+    End Function
+
+    Private Sub Reply(ByVal Text As String)
+        Port.Write(Text & ";")
+    End Sub
+
+    ''' <summary>The text family: a query gets its value back; a command with a value sets it.</summary>
+    Private Sub Answer(ByVal Command As String)
+        Console.WriteLine("CAT " & Command & ";")
+        Dim Name As String = New String(Command.TakeWhile(Function(C) Not Char.IsDigit(C)).ToArray())
+        Dim Value As String = Command.Substring(Name.Length)
+        Select Case Name
+            Case "FA", "FB", "ZZFA"
+                Dim Index As Integer = If(Name = "FB", 1, 0)
+                If Value = "" Then Reply(Name & Digits(Vfos(Index))) Else Vfos(Index) = CLng(Value) : Console.WriteLine("VFO " & "AB"(Index) & " " & Vfos(Index))
+            Case "FT"
+                If Value = "" Then Reply("FT" & Vfo) Else Vfo = CInt(Value)
+            Case "MD"
+                Dim Family As Boolean = Not (Model.Contains("KENWD") Or Model.Contains("ELECRAFT"))
+                If Value = "" Or (Family And Value.Length = 1) Then
+                    Reply("MD" & If(Family, Value, "") & Mode)
+                Else
+                    Mode = CInt(Value.Substring(Value.Length - 1)) : Console.WriteLine("Mode " & Mode)
+                End If
+            Case "ZZMD"
+                If Value = "" Then Reply("ZZMD" & Mode.ToString("00")) Else Mode = CInt(Value) : Console.WriteLine("Mode " & Mode)
+            Case "TX", "ZZTX", "TQ"
+                If Value = "" And (Name <> "TX" Or Not Model.Contains("KENWD") And Not Model.Contains("ELECRAFT")) Then
+                    Reply(Name & If(Transmitting, 1, 0))
+                Else
+                    SetState(CatTx, Value <> "0", "CAT")
+                End If
+            Case "RX"
+                SetState(CatTx, False, "CAT")
+            Case "IF"
+                Reply("IF" & Digits(Vfos(Vfo)).PadLeft(11, "0"c) & "     +0000000" & "00" & If(Transmitting, 1, 0) & Mode & "0000000 ")
+        End Select
+    End Sub
+
+    ''' <summary>Icom CI-V: the frame comes back as the echo, then the answer at the radio's address.</summary>
+    Private Sub Answer(ByVal Frame As Byte())
+        Console.WriteLine("CI-V " & BitConverter.ToString(Frame))
+        Port.Write(Frame, 0, Frame.Length)
+        If Frame.Length < 6 OrElse Frame(2) <> Civ Then Return
+        Dim Data As Byte() = Frame.Skip(5).Take(Frame.Length - 6).ToArray()
+        Dim Answer As New List(Of Byte) From {&HFE, &HFE, &HE0, Civ, Frame(4)}
+        Select Case Frame(4)
+            Case &H3
+                Dim Bcd As String = Vfos(Vfo).ToString().PadLeft(10, "0"c)
+                For Index = 4 To 0 Step -1
+                    Answer.Add(Convert.ToByte(Bcd.Substring(Index * 2, 2), 16))
+                Next
+            Case &H4
+                Answer.AddRange({CByte(Mode), CByte(1)})
+            Case &H1C
+                If Data.Length = 1 Then
+                    Answer.AddRange({Data(0), CByte(If(Transmitting, 1, 0))})
+                Else
+                    SetState(CatTx, Data(1) <> 0, "CAT")
+                    Answer = New List(Of Byte) From {&HFE, &HFE, &HE0, Civ, &HFB}
+                End If
+            Case Else
+                If Frame(4) = &H0 Or Frame(4) = &H5 Then
+                    Vfos(Vfo) = CLng(String.Concat(Data.Reverse().Select(Function(B) B.ToString("X2"))))
+                    Console.WriteLine("VFO " & "AB"(Vfo) & " " & Vfos(Vfo))
+                ElseIf Frame(4) = &H6 Then
+                    Mode = Data(0) : Console.WriteLine("Mode " & Mode)
+                End If
+                Answer = New List(Of Byte) From {&HFE, &HFE, &HE0, Civ, &HFB}
+        End Select
+        Answer.Add(&HFD)
+        Port.Write(Answer.ToArray(), 0, Answer.Count)
+    End Sub
+End Module
