@@ -241,9 +241,9 @@ Partial Public Class frmmain
         RTSOnId = Convert.ToBoolean(GetSetting(MyProductName, "SerialPort", "RtsOnId", False))
         AlwaysRaiseRTS = Convert.ToBoolean(GetSetting(MyProductName, "SerialPort", "AlwaysRaiseRTS", False))
         DisableCatTx = Convert.ToBoolean(GetSetting(MyProductName, "SerialPort", "DisableCatTx", False))
-        EndOfXmit = Convert.ToBoolean(GetSetting(MyProductName, "CWSettings", "EndOfXmit", True))
+        EndOfXmit = Convert.ToBoolean(GetSetting(MyProductName, CwSettings, "EndOfXmit", True))
         SignalFrom = GetSetting(MyProductName, "SerialPort", "cmbSignalFrom", "CTS")
-        UseUsbAudio = Convert.ToBoolean(GetSetting(MyProductName, "SerialPort", "USBAudio", True))
+        UseUsbAudio = Convert.ToBoolean(GetSetting(MyProductName, "SerialPort", "UsbAudio", True))
         Try
             ' Stored as hex text. Anything unparsable becomes address 0.
             CIVAddress = Convert.ToByte(GetSetting(MyProductName, "SerialPort", "CivAddr", 0), 16)

@@ -314,7 +314,7 @@ Partial Public Class frmmain
             Comm.BaudRate = GetSetting(MyProductName, "SerialPort", "cmbBaudRate", 9600)
             Comm.DataBits = GetSetting(MyProductName, "SerialPort", "cmbDataBits", 8)
 
-            Comm.Handshake = If(GetSetting(MyProductName, "SerialPort", "cmbflow", 0) = 0, _
+            Comm.Handshake = If(GetSetting(MyProductName, "SerialPort", "cmbFlow", 0) = 0, _
                         IO.Ports.Handshake.None, IO.Ports.Handshake.RequestToSend)
 
             Comm.Parity = GetSetting(MyProductName, "SerialPort", "cmbParity", 0)

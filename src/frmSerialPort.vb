@@ -269,7 +269,7 @@ Public Class frmSerialPort
             SaveSetting(MyAppName, "SerialPort", "cmbStopBits", cmbStopBits.SelectedItem)
             ' Parity and Handshake are stored by index, the other combos by text. The
             ' DropDownClosed handler below follows the same rule.
-            SaveSetting(MyAppName, "SerialPort", "cmbparity", cmbParity.SelectedIndex)
+            SaveSetting(MyAppName, "SerialPort", "cmbParity", cmbParity.SelectedIndex)
             SaveSetting(MyAppName, "SerialPort", "cmbFlow", cmbFlow.SelectedIndex)
             SaveSetting(MyAppName, "SerialPort", "cmbDataBits", cmbDataBits.SelectedItem)
             SaveSetting(MyAppName, "SerialPort", "CivAddr", txtCivAddress.Text)

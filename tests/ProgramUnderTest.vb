@@ -135,10 +135,20 @@ Public Class ProgramUnderTest
             Main.BeginInvoke(New Action(AddressOf Main.Close))
         Catch Closed As InvalidOperationException
         End Try
-        Assert.True(UiThread.Join(20000), "the program did not end")
+        If Not UiThread.Join(20000) Then
+            ' Its worker threads are ended all the same, or they would keep the test run alive.
+            For Each Worker In {"ClockThread", "SendOutCodeThread", "ThreadPollRadio", "ThreadPollCatPort"}
+                CType(GetType(MelroRix.frmmain).GetField(Worker, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main), Thread).Abort()
+            Next
+            UiThread.Abort()
+            Assert.True(False, "the program did not end")
+        End If
         For Each Worker In {"ClockThread", "SendOutCodeThread", "ThreadPollRadio", "ThreadPollCatPort"}
             Dim Running As Thread = GetType(MelroRix.frmmain).GetField(Worker, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main)
-            Assert.True(Running.Join(60000), Worker & " did not end")
+            If Not Running.Join(60000) Then
+                Running.Abort()
+                Assert.True(False, Worker & " did not end")
+            End If
         Next
     End Sub
 End Class
