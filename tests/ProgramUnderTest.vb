@@ -135,19 +135,21 @@ Public Class ProgramUnderTest
             Main.BeginInvoke(New Action(AddressOf Main.Close))
         Catch Closed As InvalidOperationException
         End Try
+        Dim Workers = From Worker In {"ClockThread", "SendOutCodeThread", "ThreadPollRadio", "ThreadPollCatPort"}
+                      Select CType(GetType(MelroRix.frmmain).GetField(Worker, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main), Thread)
+        ' A program that does not end has its threads ended all the same, or they would keep the
+        ' test run alive.
         If Not UiThread.Join(20000) Then
-            ' Its worker threads are ended all the same, or they would keep the test run alive.
-            For Each Worker In {"ClockThread", "SendOutCodeThread", "ThreadPollRadio", "ThreadPollCatPort"}
-                CType(GetType(MelroRix.frmmain).GetField(Worker, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main), Thread).Abort()
-            Next
             UiThread.Abort()
+            For Each Running In Workers
+                Running.Abort()
+            Next
             Assert.True(False, "the program did not end")
         End If
-        For Each Worker In {"ClockThread", "SendOutCodeThread", "ThreadPollRadio", "ThreadPollCatPort"}
-            Dim Running As Thread = GetType(MelroRix.frmmain).GetField(Worker, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main)
+        For Each Running In Workers
             If Not Running.Join(60000) Then
                 Running.Abort()
-                Assert.True(False, Worker & " did not end")
+                Assert.True(False, "a worker thread did not end")
             End If
         Next
     End Sub
