@@ -236,7 +236,7 @@ Partial Public Class frmmain
         PollingTime = Convert.ToInt32(GetSetting(MyProductName, "SerialPort", "PollingTime", 100))
         PortSignalTo = GetSetting(MyProductName, "SerialPort", "SignalTo", "RTS")
         PortName = GetSetting(MyProductName, "SerialPort", "PrimaryPort", "No Comm")
-        CwShift = Convert.ToBoolean(GetSetting(MyProductName, "SerialPort", "CwShift", True))
+        CwShift = Convert.ToBoolean(GetSetting(MyProductName, "SerialPort", "CwShift", False))
         ReverseCwShift = Convert.ToBoolean(GetSetting(MyProductName, "SerialPort", "ReverseShift", False))
         RTSOnId = Convert.ToBoolean(GetSetting(MyProductName, "SerialPort", "RtsOnId", False))
         AlwaysRaiseRTS = Convert.ToBoolean(GetSetting(MyProductName, "SerialPort", "AlwaysRaiseRTS", False))

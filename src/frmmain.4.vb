@@ -370,6 +370,7 @@ GotMixerControl:
 
     Private Sub chkEndOfTx_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkEndOfTx.CheckedChanged
         SaveSetting(MyProductName, CwSettings, "EndOfXmit", (chkEndOfTx.Checked))
+        EndOfXmit = chkEndOfTx.Checked
     End Sub
 
     Private Sub sldAudioLevel_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles sldTone.Scroll
@@ -418,8 +419,9 @@ GotMixerControl:
             ' All traffic on Comm goes through SerialPortLock, so a command and its reply are not
             ' interleaved with another caller's.
             SyncLock (SerialPortLock)
-                ' Stale input is discarded, so the bytes read next answer this write.
-                Comm.ReadExisting()      'read a line for any error messages from last write
+                ' Stale input is discarded, so the bytes read next answer this write. Mono's
+                ' ReadExisting waits out the read timeout and throws when nothing is waiting.
+                If Comm.BytesToRead > 0 Then Comm.ReadExisting()      'read a line for any error messages from last write
                 Comm.Write(data, 0, data.Length)
                 If NumberOfBytes = 0 Then   'dont read a response
                     Return RespBytes

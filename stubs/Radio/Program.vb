@@ -9,7 +9,8 @@ Imports System.Threading
 ''' answers the text CAT family (Kenwood, Yaesu, Elecraft, Flex) and Icom CI-V in the forms the
 ''' program reads; it transmits while its RTS or DTR input is raised or a CAT command keys it, and
 ''' "tx" and "rx" on its standard input key it as a microphone does, raising its RTS and DTR (the
-''' program's CTS and DSR). It prints each command it gets and each change of state.
+''' program's CTS and DSR). It prints each command it gets and each change of state, and "Key down"
+''' and "Key up" as its DTR input (a CW key line) follows the Morse.
 ''' Usage: Radio MODEL PORT END [CIV-ADDRESS-HEX]; run it and the program with LD_PRELOAD naming
 ''' libmodemlines.so (the cable stand-in, built beside it).
 ''' </summary>
@@ -85,8 +86,13 @@ Module Program
     End Sub
 
     Private Sub WatchLines()
+        Dim Key As Boolean
         Do
             SetState(LineTx, Port.CtsHolding Or Port.DsrHolding, "RTS/DTR input")
+            If Port.DsrHolding <> Key Then
+                Key = Not Key
+                Console.WriteLine(If(Key, "Key down", "Key up"))
+            End If
             Thread.Sleep(10)
         Loop
     End Sub

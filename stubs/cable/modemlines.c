@@ -3,9 +3,13 @@
  * (TIOCMGET, TIOCMSET, TIOCMBIS, TIOCMBIC) for ptys, which the kernel refuses with ENOTTY. Each
  * end's RTS and DTR are kept in a file named after its pty, in $MODEMLINES_DIR (default
  * /tmp/modemlines), so they cross processes; the file <pty>.peer names the other end of the pair.
- * Lines cross as in a null-modem cable: the peer's RTS reads as CTS, its DTR as DSR and DCD. */
+ * Lines cross as in a null-modem cable: the peer's RTS reads as CTS, its DTR as DSR and DCD.
+ * The machine's own serial ports (/dev/ttyS*, the console among them) are not on this cable:
+ * opening one fails as busy, so a program that tries every port it lists leaves them alone. */
 #define _GNU_SOURCE
 #include <dlfcn.h>
+#include <errno.h>
+#include <fcntl.h>
 #include <stdarg.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -70,4 +74,30 @@ int ioctl(int fd, unsigned long request, ...) {
     }
     write_lines(pty, request == TIOCMSET ? *bits : request == TIOCMBIS ? own | *bits : own & ~*bits);
     return 0;
+}
+
+static int open_port(const char *name, const char *path, int flags, va_list args) {
+    int (*real_open)(const char *, int, ...) = (int (*)(const char *, int, ...))dlsym(RTLD_NEXT, name);
+    mode_t mode = flags & (O_CREAT | O_TMPFILE) ? va_arg(args, mode_t) : 0;
+    if (strncmp(path, "/dev/ttyS", 9) == 0) {
+        errno = EBUSY;
+        return -1;
+    }
+    return real_open(path, flags, mode);
+}
+
+int open(const char *path, int flags, ...) {
+    va_list args;
+    va_start(args, flags);
+    int fd = open_port("open", path, flags, args);
+    va_end(args);
+    return fd;
+}
+
+int open64(const char *path, int flags, ...) {
+    va_list args;
+    va_start(args, flags);
+    int fd = open_port("open64", path, flags, args);
+    va_end(args);
+    return fd;
 }
