@@ -12,6 +12,8 @@ Public Class ProgramUnderTest
     Implements IDisposable
     ''' <summary>The program's settings name, its product; Application.ProductName names the caller's.</summary>
     Public Shared ReadOnly App As String = GetType(MelroRix.frmmain).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyProductAttribute), False).Cast(Of Reflection.AssemblyProductAttribute).Single().Product
+    ''' <summary>The main form's Shared fields of plain values as a fresh process has them.</summary>
+    Private Shared ReadOnly Fresh As Dictionary(Of Reflection.FieldInfo, Object) = GetType(MelroRix.frmmain).GetFields(Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).Where(Function(Field) (Field.FieldType.IsValueType Or Field.FieldType Is GetType(String)) And Not Field.IsLiteral And Not Field.IsInitOnly).ToDictionary(Function(Field) Field, Function(Field) Field.GetValue(Nothing))
     Public Main As MelroRix.frmmain
     Public NagsShown As Integer
     Public ReadOnly Messages As New Concurrent.ConcurrentQueue(Of String)
@@ -28,6 +30,9 @@ Public Class ProgramUnderTest
         ' Saved first, so that the console port /dev/ttyS0 is never opened.
         SaveSetting(App, "SerialPort", "PrimaryPort", PrimaryPort)
         Assert.Equal(PrimaryPort, GetSetting(App, "SerialPort", "PrimaryPort"))
+        For Each Field In Fresh
+            Field.Key.SetValue(Nothing, Field.Value)
+        Next
         Console.SetOut(IO.TextWriter.Synchronized(Output))
         UiThread.SetApartmentState(ApartmentState.STA)
         UiThread.Start()

@@ -5,12 +5,18 @@ Imports System.IO.Ports
 ''' stand-in, which the test host preloads.
 ''' </summary>
 Public Class SerialPortTests
+    Implements IDisposable
     Private Shared ReadOnly App As String = ProgramUnderTest.App
 
     Public Sub New()
         CwIdentifierTests.DeleteSettings("Cw Settings")
         CwIdentifierTests.DeleteSettings("SerialPort")
         SaveSetting(App, "Cw Settings", "Callsign", "E")
+    End Sub
+
+    ''' <summary>The serial settings go with the test, so that the next starts with no radio.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CwIdentifierTests.DeleteSettings("SerialPort")
     End Sub
 
     Private Shared Function Connected(ByVal Program As ProgramUnderTest, ByVal Text As String) As Boolean

@@ -13,9 +13,11 @@ Imports System.Threading
 ''' and "Key up" as its DTR input (a CW key line) follows the Morse.
 ''' Usage: Radio MODEL PORT END [CIV-ADDRESS-HEX]; run it and the program with LD_PRELOAD naming
 ''' libmodemlines.so (the cable stand-in, built beside it).
+''' With HRD for PORT the radio is reached instead through a stand-in for the HRD IP server (a host
+''' program) on localhost port 7809, in the framing and with the commands the program uses.
 ''' </summary>
 Module Program
-    Private Model As String
+    Private Name, Model As String
     Private Civ As Byte
     Private ReadOnly Vfos As Long() = {14070000, 7040000}
     Private Vfo As Integer
@@ -25,8 +27,14 @@ Module Program
     Private ReadOnly Lock As New Object
 
     Sub Main(ByVal Args As String())
+        Name = Args(0)
         Model = Args(0).ToUpper()
         Civ = If(Args.Length > 3, Convert.ToByte(Args(3), 16), CByte(&H76))
+        Dim Microphone As New Thread(AddressOf ReadOperator) With {.IsBackground = True}
+        If Args(1) = "HRD" Then
+            ServeHrd(Microphone)
+            Return
+        End If
         Dim Pair As Process = Process.Start(New ProcessStartInfo(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../cable/pair"), Args(1) & " " & Args(2)) With {.UseShellExecute = False})
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not Pair.HasExited Then Pair.Kill()
         While Not IO.File.Exists(Args(2))
@@ -36,7 +44,6 @@ Module Program
         Port = New SerialPort(Args(2)) With {.Encoding = Encoding.ASCII, .ReadTimeout = SerialPort.InfiniteTimeout}
         Port.Open()
         Console.WriteLine(Model & " on " & Args(1) & " (" & Args(2) & "), VFO A " & Vfos(0) & ", mode " & Mode)
-        Dim Microphone As New Thread(AddressOf ReadOperator) With {.IsBackground = True}
         Microphone.Start()
         Dim Lines As New Thread(AddressOf WatchLines) With {.IsBackground = True}
         Lines.Start()
@@ -78,8 +85,10 @@ Module Program
             Dim Line As String = Console.ReadLine()
             If Line Is Nothing Then Exit Do
             If Line.Trim() = "tx" Or Line.Trim() = "rx" Then
-                Port.RtsEnable = Line.Trim() = "tx"
-                Port.DtrEnable = Line.Trim() = "tx"
+                If Port IsNot Nothing Then
+                    Port.RtsEnable = Line.Trim() = "tx"
+                    Port.DtrEnable = Line.Trim() = "tx"
+                End If
                 SetState(MicTx, Line.Trim() = "tx", "microphone")
             End If
         Loop
@@ -172,4 +181,86 @@ Module Program
         Answer.Add(&HFD)
         Port.Write(Answer.ToArray(), 0, Answer.Count)
     End Sub
+
+    Private ReadOnly HrdModes As String() = {"LSB", "USB", "AM", "CW", "FM"}
+
+    ''' <summary>
+    ''' The HRD IP server: each request is a 16-byte header, whose first four bytes give the whole
+    ''' length, then the command in UTF-16 after a context such as "[1] "; the reply comes back in
+    ''' the same framing, ended by a zero character.
+    ''' </summary>
+    Private Sub ServeHrd(ByVal Microphone As Thread)
+        Dim Listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 7809)
+        Listener.Start()
+        Console.WriteLine(Model & " on HRD (localhost:7809), VFO A " & Vfos(0) & ", mode " & Mode)
+        Microphone.Start()
+        Do
+            Dim Client As Net.Sockets.TcpClient = Listener.AcceptTcpClient()
+            Dim Serving As New Thread(Sub() ServeHrdClient(Client)) With {.IsBackground = True}
+            Serving.Start()
+        Loop
+    End Sub
+
+    Private Sub ServeHrdClient(ByVal Client As Net.Sockets.TcpClient)
+        Using Stream As Net.Sockets.NetworkStream = Client.GetStream()
+            Do
+                Dim Header(15) As Byte
+                If Not ReadAll(Stream, Header) Then Exit Do
+                Dim Command(BitConverter.ToInt32(Header, 0) - 17) As Byte
+                If Not ReadAll(Stream, Command) Then Exit Do
+                Dim Answer As Byte() = Encoding.Unicode.GetBytes(AnswerHrd(Encoding.Unicode.GetString(Command).Split(ChrW(0))(0)) & ChrW(0))
+                Dim Reply(15 + Answer.Length) As Byte
+                BitConverter.GetBytes(Reply.Length).CopyTo(Reply, 0)
+                Array.Copy(Header, 4, Reply, 4, 12)
+                Answer.CopyTo(Reply, 16)
+                Stream.Write(Reply, 0, Reply.Length)
+            Loop
+        End Using
+        Client.Close()
+    End Sub
+
+    Private Function ReadAll(ByVal Stream As IO.Stream, ByVal Buffer As Byte()) As Boolean
+        Dim Count As Integer = 0
+        While Count < Buffer.Length
+            Dim Read As Integer = Stream.Read(Buffer, Count, Buffer.Length - Count)
+            If Read = 0 Then Return False
+            Count += Read
+        End While
+        Return True
+    End Function
+
+    ''' <summary>Answers from the radio's state; a command that sets something gets "OK".</summary>
+    Private Function AnswerHrd(ByVal Command As String) As String
+        Console.WriteLine("HRD " & Command)
+        Dim Words As String() = Command.Substring(Command.IndexOf("]"c) + 1).Trim().Split(" "c)
+        Select Case Words(0) & " " & Words(1)
+            Case "get context"
+                Return "1"
+            Case "get id"
+                Return "HRD IP Server stand-in"
+            Case "get radio"
+                Return Name
+            Case "get buttons"
+                Return "ATT,NB,TX,TX Data,Tune"
+            Case "get dropdowns"
+                Return "AGC,Mode,Filter"
+            Case "get dropdown-list"
+                Return String.Join(",", HrdModes)
+            Case "get dropdown-text"
+                Return "Mode: " & HrdModes(Mode)
+            Case "get frequency"
+                Return Vfos(Vfo).ToString()
+            Case "get button-select"
+                Return If(Transmitting, "1", "0")
+            Case "set frequency-hz"
+                Vfos(Vfo) = CLng(Words(2))
+                Console.WriteLine("VFO " & "AB"(Vfo) & " " & Vfos(Vfo))
+            Case "set dropdown"
+                Mode = CInt(Words(Words.Length - 1))
+                Console.WriteLine("Mode " & Mode)
+            Case "set button-select"
+                SetState(CatTx, Words(Words.Length - 1) = "1", "HRD")
+        End Select
+        Return "OK"
+    End Function
 End Module
