@@ -23,9 +23,15 @@ Public Class SerialPortTests
         Return ProgramUnderTest.WaitFor(Function() Program.OnUi(Function() Program.Main.lblConnected.Text) = Text, 20000)
     End Function
 
+    ''' <summary>Clicks Send and waits for the radio to be unkeyed.</summary>
+    Private Shared Sub Send(ByVal Program As ProgramUnderTest, ByVal Radio As RadioUnderTest, ByVal Unkeyed As String)
+        Program.OnUi(Sub() Program.Main.cmdSend.PerformClick())
+        Assert.True(ProgramUnderTest.WaitFor(Function() Radio.Printed(Unkeyed)))
+    End Sub
+
     ''' <summary>What the radio printed from the line first seen, commands left out.</summary>
     Private Shared Function StatesFrom(ByVal Radio As RadioUnderTest, ByVal First As String) As String()
-        Return Radio.Lines.SkipWhile(Function(Line) Line <> First).Where(Function(Line) Not Line.StartsWith("C")).ToArray()
+        Return Radio.Lines.SkipWhile(Function(Line) Line <> First).Where(Function(Line) Not Line.StartsWith("C") And Not Line.StartsWith("HRD ")).ToArray()
     End Function
 
     <Fact>
@@ -71,8 +77,7 @@ Public Class SerialPortTests
         SaveSetting(App, "Cw Settings", "KeyOption", "EveryTx")
         Using Radio As New RadioUnderTest("Kenwd", "/dev/ttyUSB3"), Program As New ProgramUnderTest(Radio.Port)
             Assert.True(Connected(Program, "Connected to Kenwd via /dev/ttyUSB3"))
-            Program.OnUi(Sub() Program.Main.cmdSend.PerformClick())
-            Assert.True(ProgramUnderTest.WaitFor(Function() Radio.Printed("RX (CAT)")))
+            Send(Program, Radio, "RX (CAT)")
             Assert.Single(Program.KeyDowns())
             Assert.Equal({"TX (CAT)", "RX (CAT)"}, StatesFrom(Radio, "TX (CAT)"))
 
@@ -93,8 +98,7 @@ Public Class SerialPortTests
         SaveSetting(App, "SerialPort", "UseAudioCode", False)
         Using Radio As New RadioUnderTest("Kenwd", "/dev/ttyUSB3"), Program As New ProgramUnderTest(Radio.Port)
             Assert.True(Connected(Program, "Connected to Kenwd via /dev/ttyUSB3"))
-            Program.OnUi(Sub() Program.Main.cmdSend.PerformClick())
-            Assert.True(ProgramUnderTest.WaitFor(Function() Radio.Printed("RX (CAT)")))
+            Send(Program, Radio, "RX (CAT)")
             Assert.Equal({"TX (CAT)", "Mode 3", "VFO A 14070600", "Key down", "Key up", "Mode 1", "VFO A 14070000", "RX (CAT)"}, StatesFrom(Radio, "TX (CAT)"))
             Assert.Empty(Program.KeyDowns())
         End Using
@@ -111,8 +115,7 @@ Public Class SerialPortTests
         SaveSetting(App, "Cw Settings", "Callsign", "EE")
         Using Radio As New RadioUnderTest("Ic 7200", "/dev/ttyUSB5"), Key As New RadioUnderTest("RTS", "/dev/ttyUSB6"), Program As New ProgramUnderTest(Radio.Port)
             Assert.True(Connected(Program, "Connected to Ic 7200 via /dev/ttyUSB5"))
-            Program.OnUi(Sub() Program.Main.cmdSend.PerformClick())
-            Assert.True(ProgramUnderTest.WaitFor(Function() Radio.Printed("RX (CAT)")))
+            Send(Program, Radio, "RX (CAT)")
             Assert.Equal({"TX (CAT)", "Mode 3", "VFO A 14070600", "Mode 1", "VFO A 14070000", "RX (CAT)"}, StatesFrom(Radio, "TX (CAT)"))
             ' Two dits for "EE"; Mono raises DTR as it opens a port, so the first is down already.
             Assert.Equal({"Key down", "Key up", "Key down", "Key up"}, Key.Lines.Where(Function(Line) Line.StartsWith("Key")))
@@ -178,9 +181,8 @@ Public Class SerialPortTests
         SaveSetting(App, "SerialPort", "UseAudioCode", False)
         Using Radio As New RadioUnderTest("Ic 7200", "HRD"), Key As New RadioUnderTest("RTS", "/dev/ttyUSB6"), Program As New ProgramUnderTest(Key.Port)
             Assert.True(Connected(Program, "Connected to Ic 7200 via HRD IP Server stand-in"))
-            Program.OnUi(Sub() Program.Main.cmdSend.PerformClick())
-            Assert.True(ProgramUnderTest.WaitFor(Function() Radio.Printed("RX (HRD)")))
-            Assert.Equal({"TX (HRD)", "Mode 3", "VFO A 14070600", "Mode 1", "VFO A 14070000", "RX (HRD)"}, Radio.Lines.SkipWhile(Function(Line) Line <> "TX (HRD)").Where(Function(Line) Not Line.StartsWith("HRD")))
+            Send(Program, Radio, "RX (HRD)")
+            Assert.Equal({"TX (HRD)", "Mode 3", "VFO A 14070600", "Mode 1", "VFO A 14070000", "RX (HRD)"}, StatesFrom(Radio, "TX (HRD)"))
             Assert.Equal("Key up", Key.Lines.Last())
             Assert.Empty(Program.KeyDowns())
         End Using
