@@ -10,12 +10,17 @@ Public Class RadioUnderTest
 
     Public Sub New(ByVal Model As String, ByVal Port As String, Optional ByVal Civ As String = "")
         Me.Port = Port
-        Dim Program As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/Radio/bin/Debug/net48/Radio.exe"))
+        Dim Program As String = Stub("Radio/bin/Debug/net48/Radio.exe")
         Radio = Process.Start(New ProcessStartInfo("mono", String.Join(" ", Program, """" & Model & """", Port, "/tmp/radio" & IO.Path.GetFileName(Port), Civ)) With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
         AddHandler Radio.OutputDataReceived, Sub(Sender, Line) If Line.Data IsNot Nothing Then Output.Enqueue(Line.Data)
         Radio.BeginOutputReadLine()
         Assert.True(ProgramUnderTest.WaitFor(Function() Printed(" on " & Port)), "the radio did not start")
     End Sub
+
+    ''' <summary>The full path of a file in the project's stubs/ folder.</summary>
+    Public Shared Function Stub(ByVal File As String) As String
+        Return IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs", File))
+    End Function
 
     Public ReadOnly Property Lines As List(Of String)
         Get

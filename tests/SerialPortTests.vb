@@ -154,7 +154,7 @@ Public Class SerialPortTests
     Public Sub CatPassThroughRelaysAnotherProgramsCommandsOverAVirtualPair()
         SaveSetting(App, "SerialPort", "SignalTo", "Kenwd")
         SaveSetting(App, "SerialPort", "CatPort", "/dev/ttyUSB8")
-        Dim Pair As Process = Process.Start(New ProcessStartInfo("bash", IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/cable/pair")) & " /dev/ttyUSB8 /dev/ttyUSB9") With {.UseShellExecute = False})
+        Dim Pair As Process = Process.Start(New ProcessStartInfo("bash", RadioUnderTest.Stub("cable/pair") & " /dev/ttyUSB8 /dev/ttyUSB9") With {.UseShellExecute = False})
         Try
             Assert.True(ProgramUnderTest.WaitFor(Function() IO.File.Exists("/dev/ttyUSB9")))
             Thread.Sleep(500)

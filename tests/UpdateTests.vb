@@ -11,7 +11,7 @@ Public Class UpdateTests
 
     ''' <summary>Starts the stand-in server on the proxy's port, serving the given folder.</summary>
     Private Shared Function StartServer(ByVal Folder As String) As Process
-        Dim Server As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/UpdateServer/bin/Debug/net48/UpdateServer.exe"))
+        Dim Server As String = RadioUnderTest.Stub("UpdateServer/bin/Debug/net48/UpdateServer.exe")
         Dim Started As Process = Process.Start(New ProcessStartInfo("mono", """" & Server & """ 18431 """ & Folder & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Started.StandardOutput.ReadLine()
         Return Started
@@ -40,7 +40,7 @@ Public Class UpdateTests
 
     <Fact>
     Public Sub ANewerVersionIsDownloadedHandedOnAndTheProgramExits()
-        Using Screen As New OwnScreen(), Server As Process = StartServer(IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/UpdateServer/files")))
+        Using Screen As New OwnScreen(), Server As Process = StartServer(RadioUnderTest.Stub("UpdateServer/files"))
             Try
                 Dim Program As Process = Screen.StartProgram()
                 Screen.ClickButton("Continue")

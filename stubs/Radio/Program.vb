@@ -80,6 +80,16 @@ Module Program
         End SyncLock
     End Sub
 
+    Private Sub Tune(ByVal Index As Integer, ByVal Frequency As Long)
+        Vfos(Index) = Frequency
+        Console.WriteLine("VFO " & "AB"(Index) & " " & Frequency)
+    End Sub
+
+    Private Sub SetMode(ByVal Value As Integer)
+        Mode = Value
+        Console.WriteLine("Mode " & Mode)
+    End Sub
+
     Private Sub ReadOperator()
         Do
             Dim Line As String = Console.ReadLine()
@@ -122,7 +132,7 @@ Module Program
         Select Case Name
             Case "FA", "FB", "ZZFA"
                 Dim Index As Integer = If(Name = "FB", 1, 0)
-                If Value = "" Then Reply(Name & Digits(Vfos(Index))) Else Vfos(Index) = CLng(Value) : Console.WriteLine("VFO " & "AB"(Index) & " " & Vfos(Index))
+                If Value = "" Then Reply(Name & Digits(Vfos(Index))) Else Tune(Index, CLng(Value))
             Case "FT"
                 If Value = "" Then Reply("FT" & Vfo) Else Vfo = CInt(Value)
             Case "MD"
@@ -130,10 +140,10 @@ Module Program
                 If Value = "" Or (Family And Value.Length = 1) Then
                     Reply("MD" & If(Family, Value, "") & Mode)
                 Else
-                    Mode = CInt(Value.Substring(Value.Length - 1)) : Console.WriteLine("Mode " & Mode)
+                    SetMode(CInt(Value.Substring(Value.Length - 1)))
                 End If
             Case "ZZMD"
-                If Value = "" Then Reply("ZZMD" & Mode.ToString("00")) Else Mode = CInt(Value) : Console.WriteLine("Mode " & Mode)
+                If Value = "" Then Reply("ZZMD" & Mode.ToString("00")) Else SetMode(CInt(Value))
             Case "TX", "ZZTX", "TQ"
                 If Value = "" And (Name <> "TX" Or Not Model.Contains("KENWD") And Not Model.Contains("ELECRAFT")) Then
                     Reply(Name & If(Transmitting, 1, 0))
@@ -171,10 +181,9 @@ Module Program
                 End If
             Case Else
                 If Frame(4) = &H0 Or Frame(4) = &H5 Then
-                    Vfos(Vfo) = CLng(String.Concat(Data.Reverse().Select(Function(B) B.ToString("X2"))))
-                    Console.WriteLine("VFO " & "AB"(Vfo) & " " & Vfos(Vfo))
+                    Tune(Vfo, CLng(String.Concat(Data.Reverse().Select(Function(B) B.ToString("X2")))))
                 ElseIf Frame(4) = &H6 Then
-                    Mode = Data(0) : Console.WriteLine("Mode " & Mode)
+                    SetMode(Data(0))
                 End If
                 Answer = New List(Of Byte) From {&HFE, &HFE, &HE0, Civ, &HFB}
         End Select
@@ -253,11 +262,9 @@ Module Program
             Case "get button-select"
                 Return If(Transmitting, "1", "0")
             Case "set frequency-hz"
-                Vfos(Vfo) = CLng(Words(2))
-                Console.WriteLine("VFO " & "AB"(Vfo) & " " & Vfos(Vfo))
+                Tune(Vfo, CLng(Words(2)))
             Case "set dropdown"
-                Mode = CInt(Words(Words.Length - 1))
-                Console.WriteLine("Mode " & Mode)
+                SetMode(CInt(Words(Words.Length - 1)))
             Case "set button-select"
                 SetState(CatTx, Words(Words.Length - 1) = "1", "HRD")
         End Select
