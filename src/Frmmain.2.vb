@@ -93,6 +93,10 @@ Partial Public Class frmmain
         If SmallClockShowing Then
             frmSmallClock.Close()
         End If
+
+        If SoundCardShowing Then
+            frmSoundCard.Close()
+        End If
         dsb.Stop()
         dsb.Dispose()
         ds.Dispose()
@@ -149,6 +153,9 @@ Partial Public Class frmmain
     End Sub
 
     Private Sub frmmain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Under Mono, setting ShowInTaskbar recreates the window and raises Load again; the
+        ' program loads once.
+        If isRunning Then Exit Sub
 
         Windows.GetWindowPos(Me)
 
@@ -391,12 +398,13 @@ Partial Public Class frmmain
             End If
             If RTSOnId And Comm.IsOpen Then Comm.RtsEnable = True
             Thread.Sleep(100)
+            IsSending = True
             WaitHandleSendCode.Set()
             Dim count As Integer = 0
-            IsSending = True
-            ' Waits at most 200 x 50 ms = 10 seconds for the sender thread to clear IsSending, so
-            ' a stalled send cannot block polling forever.
-            While IsSending And count < 200
+            ' Waits for the sender thread to clear IsSending: to the end of an ID, however long,
+            ' and at most 200 x 50 ms = 10 seconds for the pulser, which runs until it is stopped,
+            ' so that it cannot block polling forever.
+            While IsSending And (count < 200 Or isCwIder)
                 Thread.Sleep(50)
                 count += 1
             End While

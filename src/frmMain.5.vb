@@ -410,7 +410,7 @@ Partial Public Class frmmain
         ManualSend = True
     End Sub
 
-    Private Sub CloseApp()
+    Friend Sub CloseApp()
 
         Try
             Application.Exit()

@@ -191,7 +191,7 @@ Partial Class frmmain
         Me.lblTimeToId.Font = New System.Drawing.Font("Consolas", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblTimeToId.Location = New System.Drawing.Point(27, 364)
         Me.lblTimeToId.Name = "lblTimeToId"
-        Me.lblTimeToId.Size = New System.Drawing.Size(315, 18)
+        Me.lblTimeToId.Size = New System.Drawing.Size(315, 22)
         Me.lblTimeToId.TabIndex = 2
         Me.lblTimeToId.Text = "00:00"
         Me.lblTimeToId.TextAlign = System.Drawing.ContentAlignment.TopCenter

@@ -14,6 +14,8 @@ Public Class frmSerialPort
     ''' Lets frmmain know the dialog is gone, so it can be shown again.
     ''' </summary>
     Private Sub frmSerialPort_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Under Mono, Application.Exit raises this again once the main window has closed the form.
+        If IsDisposed Then Exit Sub
 
         frmmain.SerialPortShowing = False
 

@@ -1,6 +1,8 @@
 Public Class frmSmallClock
 
     Private Sub frmSmallClock_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Under Mono, Application.Exit raises this again once the main window has closed the form.
+        If IsDisposed Then Exit Sub
         Windows.SaveWindowPos(Me)
         frmmain.SmallClockShowing = False
         frmmain.ShowSmallClockToolStripMenuItem.Checked = False

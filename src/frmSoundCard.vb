@@ -16,6 +16,8 @@ Public Class frmSoundCard
     Dim FormLoading As Boolean = False
 
     Private Sub frmSoundCard_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Under Mono, Application.Exit raises this again once the main window has closed the form.
+        If IsDisposed Then Exit Sub
         Call SaveWindowPos(Me)
         Dim Dummy As Short
         ' The mixer state is saved on every close, whichever branch set the controls, so the wave

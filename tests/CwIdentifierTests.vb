@@ -42,7 +42,20 @@ Public Class CwIdentifierTests
     End Sub
 
     <Fact>
-    Public Sub OnTimeSendsTheIdWhenTheCountRunsOutAndStartsItAgain()
+    Public Sub AnIdLongerThanTenSecondsIsSentOnce()
+        SaveSetting(App, "Cw Settings", "WPM", 10)
+        SaveSetting(App, "Cw Settings", "Callsign", "00000")
+        Using Program As New ProgramUnderTest()
+            Program.OnUi(Sub() Program.Main.cmdSend.PerformClick())
+            ' 10 WPM: each "0", five dahs and their gaps, takes 2.76 s; the ID 13.8 s.
+            Assert.True(ProgramUnderTest.WaitFor(Function() Program.KeyDowns.Count = 25 AndAlso Not MelroRix.frmmain.ManualSend, 20000))
+            Thread.Sleep(3000)
+            Assert.Equal(25, Program.KeyDowns.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OnTimeShowsTheCountSendsTheIdWhenItRunsOutAndStartsItAgain()
         SaveSetting(App, "Cw Settings", "KeyOption", "OnTime")
         SaveSetting(App, "Cw Settings", "TimeInterval", 5)
         SaveSetting(App, "Cw Settings", "Callsign", "E")
@@ -51,6 +64,14 @@ Public Class CwIdentifierTests
             Program.OnUi(Sub() Program.Main.cmdResetTime.PerformClick())
             MelroRix.frmmain.TimeToId = 3
             Assert.True(ProgramUnderTest.WaitFor(Function() Program.OnUi(Function() Program.Main.lblTimeToId.Text) = "Time to Id : 00:01"))
+            ' The label paints its text only where a whole line of its font fits.
+            Assert.True(Program.OnUi(Function()
+                                         Dim Label As Label = Program.Main.lblTimeToId
+                                         Using Picture As New Drawing.Bitmap(Label.Width, Label.Height), Canvas As Drawing.Graphics = Drawing.Graphics.FromImage(Picture)
+                                             ProgramUnderTest.Raise(Label, "OnPaint", New PaintEventArgs(Canvas, Label.ClientRectangle))
+                                             Return Enumerable.Range(0, Picture.Width).Any(Function(X) Enumerable.Range(0, Picture.Height).Any(Function(Y) Picture.GetPixel(X, Y).A > 0))
+                                         End Using
+                                     End Function))
             Assert.True(ProgramUnderTest.WaitFor(Function() Program.KeyDowns.Count = 1 AndAlso MelroRix.frmmain.TimeToId > 0))
             Assert.InRange(MelroRix.frmmain.TimeToId, 295, 300)
             MelroRix.frmmain.TimeToId = 100

@@ -10,7 +10,7 @@ Public Class MainWindowTests
     End Function
 
     <Fact>
-    Public Sub SmallClockShowsTheCountAndComesBackAtTheNextStart()
+    Public Sub SmallClockShowsTheCountComesBackAtTheNextStartAndEndsWithTheProgram()
         Using Program As New ProgramUnderTest()
             Program.OnUi(Sub() Program.Main.ShowSmallClockToolStripMenuItem.PerformClick())
             Assert.True(ProgramUnderTest.WaitFor(Function() Program.OnUi(Function() OpenForm(Of MelroRix.frmSmallClock)().lblClock.Text = Program.Main.lblTimeToId.Text.Substring(13))))
@@ -19,6 +19,14 @@ Public Class MainWindowTests
             Assert.True(Program.OnUi(Function() OpenForm(Of MelroRix.frmSmallClock)() IsNot Nothing AndAlso Program.Main.ShowSmallClockToolStripMenuItem1.Checked))
             Program.OnUi(Sub() Program.Main.ShowSmallClockToolStripMenuItem.PerformClick())
             Assert.Null(Program.OnUi(Function() OpenForm(Of MelroRix.frmSmallClock)()))
+        End Using
+        Using Screen As New OwnScreen()
+            Dim Running As Process = Screen.StartProgram("""Windows"", ""ShowSmallClock"", ""True""")
+            Screen.ClickButton("Continue")
+            Screen.FindWindow("^ID Time$")
+            Screen.ClickFileExit()
+            Screen.ClickButton("Continue")
+            Assert.True(Running.WaitForExit(20000))
         End Using
     End Sub
 
@@ -32,15 +40,21 @@ Public Class MainWindowTests
         For Close = 1 To 3
             Dim Warnings As Integer = Program.Dialogs.Count
             Program.StopTrayWarning = (Close = 2)
-            Program.OnUi(Sub() Main.Close())
+            Program.CloseWindow()
+            Assert.True(ProgramUnderTest.WaitFor(Function() Not Program.OnUi(Function() Main.Visible)))
             Assert.Equal(Close <= 2, Program.Dialogs.Count > Warnings)
-            Assert.False(Program.OnUi(Function() Main.Visible))
             Program.OnUi(Sub() Main.RestoreToolStripMenuItem.PerformClick())
             Assert.True(Program.OnUi(Function() Main.Visible))
         Next
         Assert.All(Program.Dialogs, Sub(Dialog) Assert.StartsWith("frmTrayWarning", Dialog))
+        Program.CloseWindow()
+        Assert.True(ProgramUnderTest.WaitFor(Function() Not Program.OnUi(Function() Main.Visible)))
+        Program.OnUi(Sub() Main.ShowSmallClockToolStripMenuItem1.PerformClick())
+        Assert.NotNull(Program.OnUi(Function() OpenForm(Of MelroRix.frmSmallClock)()))
+        Assert.Equal(1, Program.NagsShown)
         Program.OnUi(Sub() Main.RunInTrayToolStripMenuItem.PerformClick())
         Program.OnUi(Sub() Main.CloseToolStripMenuItem.PerformClick())
+        Assert.Equal(2, Program.NagsShown)
         Program.Dispose()
     End Sub
 
@@ -71,12 +85,24 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub AboutAndTheExceptionDialogShowTheirText()
+    Public Sub AboutAndTheExceptionDialogShowTheirTextAndTheProgramEndsAfterTheExceptionDialog()
         Using Program As New ProgramUnderTest()
             Program.OnUi(Sub() Program.Main.AboutToolStripMenuItem.PerformClick())
             Dim Failure As New InvalidOperationException("a failure no one caught")
             Program.OnUi(Sub() GetType(ApplicationServices.WindowsFormsApplicationBase).GetMethod("OnUnhandledException", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MelroRix.My.MyProject.Application, {New ApplicationServices.UnhandledExceptionEventArgs(True, Failure)}))
             Assert.Equal({"frmAbout: MelroRix Version 2.0.0", "frmException: " & Failure.ToString()}, Program.Dialogs)
+            ' Ended as File > Exit ends it, through the trial nag.
+            Assert.Equal(2, Program.NagsShown)
+            Assert.True(Program.Main.IsDisposed)
+        End Using
+        ' From the licence manager that the trial nag opens: its web link fails here.
+        Using Screen As New OwnScreen()
+            Dim Running As Process = Screen.StartProgram()
+            Screen.ClickButton("Purchase / Manage License Key")
+            Screen.ClickButton("Update Pasword/Email")
+            Screen.FindWindow("^Program Error$")
+            Screen.ClickButton("Close")
+            Assert.True(Running.WaitForExit(20000))
         End Using
     End Sub
 

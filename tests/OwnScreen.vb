@@ -42,12 +42,12 @@ Public Class OwnScreen
         Return Started(0)
     End Function
 
-    ''' <summary>The id of the window on this screen whose name matches, waiting up to 30 s for it.</summary>
+    ''' <summary>The id of the newest window on this screen whose name matches, waiting up to 30 s for it.</summary>
     Public Function FindWindow(ByVal Name As String) As String
         Dim Search As ProcessStartInfo = Command("timeout", "30 xdotool search --sync --onlyvisible --name """ & Name & """")
         Search.RedirectStandardOutput = True
         Using Searching As Process = Process.Start(Search)
-            Dim Window As String = Searching.StandardOutput.ReadLine()
+            Dim Window As String = Searching.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).LastOrDefault()
             Searching.WaitForExit()
             Assert.True(Window IsNot Nothing, "no window " & Name)
             Return Window
@@ -62,6 +62,14 @@ Public Class OwnScreen
     ''' <summary>Clicks the button with this text.</summary>
     Public Sub ClickButton(ByVal Text As String)
         Click(FindWindow("^" & Text & "$"))
+    End Sub
+
+    ''' <summary>Opens the main window's File menu and clicks its Exit item, as a user does.</summary>
+    Public Sub ClickFileExit()
+        Dim Menu As String = FindWindow("^MenuStrip1$")
+        Click(Menu, 30, 14)
+        Thread.Sleep(1000)
+        Click(Menu, 63, 75)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -131,13 +131,18 @@ Public Class ProgramUnderTest
         Return True
     End Function
 
+    ''' <summary>Closes the main window as a window manager's close button does (../shared/tools/wmclose.c).</summary>
+    Public Sub CloseWindow()
+        Process.Start(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "wmclose"), OnUi(Function() Main.Handle.ToString())).WaitForExit()
+    End Sub
+
     ''' <summary>
-    ''' Closes the main window as File, Exit does, and waits for the program to end, its worker
-    ''' threads included, since the next program shares their Shared fields.
+    ''' Ends the program as File, Exit does, and waits for it to end, its worker threads included,
+    ''' since the next program shares their Shared fields.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
-            Main.BeginInvoke(New Action(AddressOf Main.Close))
+            Main.BeginInvoke(New Action(AddressOf Main.ExitToolStripMenuItem.PerformClick))
         Catch Closed As InvalidOperationException
         End Try
         Dim Workers = From Worker In {"ClockThread", "SendOutCodeThread", "ThreadPollRadio", "ThreadPollCatPort"}

@@ -19,6 +19,9 @@ Namespace My
             My.Forms.frmException.txtError.Text = e.Exception.ToString()
             My.Forms.frmException.TopMost = True
             My.Forms.frmException.ShowDialog()
+            ' The program then ends as File > Exit ends it.
+            e.ExitApplication = False
+            My.Forms.frmmain.CloseApp()
         End Sub
 
         ''' <summary>
