@@ -322,12 +322,12 @@ Partial Public Class frmmain
                 'Get then set, Mode Switch
                 Try
                     If _set = False Then
-                        Dim rx = SendAndReadBytes({&H0, &H0, &H0, &H0, &H3}, 4)
+                        Dim rx = SendAndReadBytes({&H0, &H0, &H0, &H0, &H3}, 5)
                         'save the mode to be used in set mode
                         radioMode = rx(4)
-                        If rx(0) = &H0 Then
+                        If rx(4) = &H0 Then
                             Return "LSB"
-                        ElseIf rx(0) = &H1 Then
+                        ElseIf rx(4) = &H1 Then
                             Return "USB"
                         Else
                             Return "?"

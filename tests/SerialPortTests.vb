@@ -92,14 +92,20 @@ Public Class SerialPortTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub CodeByDtrOnTheSamePortIsSentInCwAtTheShiftedFrequencyAndTheRadioPutBack()
-        SaveSetting(App, "SerialPort", "SignalTo", "Kenwd")
+    ''' <summary>A text CAT radio, then Yaesu's binary CAT: the FT-857 and each other model that takes a branch of its own.</summary>
+    <Theory>
+    <InlineData("Kenwd", "Mode 3")>
+    <InlineData("FT-857", "Mode 2")>
+    <InlineData("FT-920", "Mode 3")>
+    <InlineData("FT-1000", "Mode 3")>
+    <InlineData("FT-1000MP", "Mode 3")>
+    Public Sub CodeByDtrOnTheSamePortIsSentInCwAtTheShiftedFrequencyAndTheRadioPutBack(ByVal Model As String, ByVal Cw As String)
+        SaveSetting(App, "SerialPort", "SignalTo", Model)
         SaveSetting(App, "SerialPort", "UseAudioCode", False)
-        Using Radio As New RadioUnderTest("Kenwd", "/dev/ttyUSB3"), Program As New ProgramUnderTest(Radio.Port)
-            Assert.True(Connected(Program, "Connected to Kenwd via /dev/ttyUSB3"))
+        Using Radio As New RadioUnderTest(Model, "/dev/ttyUSB3"), Program As New ProgramUnderTest(Radio.Port)
+            Assert.True(Connected(Program, "Connected to " & Model & " via /dev/ttyUSB3"))
             Send(Program, Radio, "RX (CAT)")
-            Assert.Equal({"TX (CAT)", "Mode 3", "VFO A 14070600", "Key down", "Key up", "Mode 1", "VFO A 14070000", "RX (CAT)"}, StatesFrom(Radio, "TX (CAT)"))
+            Assert.Equal({"TX (CAT)", Cw, "VFO A 14070600", "Key down", "Key up", "Mode 1", "VFO A 14070000", "RX (CAT)"}, StatesFrom(Radio, "TX (CAT)"))
             Assert.Empty(Program.KeyDowns())
         End Using
     End Sub

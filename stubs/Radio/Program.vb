@@ -6,8 +6,9 @@ Imports System.Threading
 ''' Stand-in for a radio on the end of a serial cable. Started with a model name from the Serial
 ''' Port dialog's list, the port the program will open and the other end's name, it makes the pty
 ''' pair (stubs/cable/pair) and simulates one radio: VFO A and B, mode and transmit state. It
-''' answers the text CAT family (Kenwood, Yaesu, Elecraft, Flex) and Icom CI-V in the forms the
-''' program reads; it transmits while its RTS or DTR input is raised or a CAT command keys it, and
+''' answers the text CAT family (Kenwood, Yaesu, Elecraft, Flex), Yaesu's binary CAT (FT-857,
+''' FT-897, FT-920, FT-1000, FT-1000MP) and Icom CI-V in the forms the program reads; it transmits
+''' while its RTS or DTR input is raised or a CAT command keys it, and
 ''' "tx" and "rx" on its standard input key it as a microphone does, raising its RTS and DTR (the
 ''' program's CTS and DSR). It prints each command it gets and each change of state, and "Key down"
 ''' and "Key up" as its DTR input (a CW key line) follows the Morse.
@@ -21,7 +22,7 @@ Module Program
     Private Civ As Byte
     Private ReadOnly Vfos As Long() = {14070000, 7040000}
     Private Vfo As Integer
-    Private Mode As Integer = 1 ' 0 LSB, 1 USB, 3 CW
+    Private Mode As Integer = 1 ' 0 LSB, 1 USB, 3 CW (2 on the FT-857 and FT-897)
     Private CatTx, MicTx, LineTx As Boolean
     Private Port As SerialPort
     Private ReadOnly Lock As New Object
@@ -29,6 +30,7 @@ Module Program
     Sub Main(ByVal Args As String())
         Name = Args(0)
         Model = Args(0).ToUpper()
+        Dim Binary As Boolean = {"FT-857", "FT-897", "FT-920", "FT-1000", "FT-1000MP"}.Contains(Model)
         Civ = If(Args.Length > 3, Convert.ToByte(Args(3), 16), CByte(&H76))
         Dim Microphone As New Thread(AddressOf ReadOperator) With {.IsBackground = True}
         If Args(1) = "HRD" Then
@@ -51,10 +53,10 @@ Module Program
         Dim Frame As New List(Of Byte)
         Do
             Dim Value As Integer = Port.ReadByte()
-            If Model.StartsWith("IC") Then
+            If Model.StartsWith("IC") Or Binary Then
                 Frame.Add(CByte(Value))
-                If Value = &HFD Then
-                    Answer(Frame.ToArray())
+                If If(Binary, Frame.Count = 5, Value = &HFD) Then
+                    If Binary Then AnswerYaesu(Frame.ToArray()) Else Answer(Frame.ToArray())
                     Frame.Clear()
                 End If
             ElseIf Value = AscW(";"c) Then
@@ -166,10 +168,7 @@ Module Program
         Dim Answer As New List(Of Byte) From {&HFE, &HFE, &HE0, Civ, Frame(4)}
         Select Case Frame(4)
             Case &H3
-                Dim Bcd As String = Vfos(Vfo).ToString().PadLeft(10, "0"c)
-                For Index = 4 To 0 Step -1
-                    Answer.Add(Convert.ToByte(Bcd.Substring(Index * 2, 2), 16))
-                Next
+                Answer.AddRange(ToBcd(Vfos(Vfo), 5).Reverse())
             Case &H4
                 Answer.AddRange({CByte(Mode), CByte(1)})
             Case &H1C
@@ -181,7 +180,7 @@ Module Program
                 End If
             Case Else
                 If Frame(4) = &H0 Or Frame(4) = &H5 Then
-                    Tune(Vfo, CLng(String.Concat(Data.Reverse().Select(Function(B) B.ToString("X2")))))
+                    Tune(Vfo, FromBcd(Data.Reverse()))
                 ElseIf Frame(4) = &H6 Then
                     SetMode(Data(0))
                 End If
@@ -189,6 +188,60 @@ Module Program
         End Select
         Answer.Add(&HFD)
         Port.Write(Answer.ToArray(), 0, Answer.Count)
+    End Sub
+
+    ''' <summary>A number as Count BCD bytes, the most significant first.</summary>
+    Private Function ToBcd(ByVal Value As Long, ByVal Count As Integer) As Byte()
+        Dim Text As String = Value.ToString().PadLeft(Count * 2, "0"c)
+        Return Enumerable.Range(0, Count).Select(Function(Index) Convert.ToByte(Text.Substring(Index * 2, 2), 16)).ToArray()
+    End Function
+
+    Private Function FromBcd(ByVal Bytes As IEnumerable(Of Byte)) As Long
+        Return CLng(String.Concat(Bytes.Select(Function(B) B.ToString("X2"))))
+    End Function
+
+    ''' <summary>
+    ''' Yaesu's binary CAT: four data bytes, then the opcode. A frequency is four BCD bytes in tens of
+    ''' hertz, the least significant first on the FT-1000 and FT-1000MP; an all-zero 0A reads it. The
+    ''' transmit state is bit 7 of the first byte read. 0C takes the mode from the first data byte or
+    ''' the fourth, as the program sends both, and the FT-920 reads and sets USB as 40. 00 00 00 00 07,
+    ''' which the program sends on the FT-857 and FT-897 both to read the transmit state and to set
+    ''' mode 0, is read as the former.
+    ''' </summary>
+    Private Sub AnswerYaesu(ByVal Frame As Byte())
+        Console.WriteLine("CAT " & BitConverter.ToString(Frame))
+        Dim Data As Byte() = Frame.Take(4).ToArray()
+        Dim Reversed As Boolean = Model.StartsWith("FT-1000")
+        Dim Frequency As Byte() = ToBcd(Vfos(Vfo) \ 10, 4)
+        If Reversed Then Array.Reverse(Frequency)
+        Dim Answer As Byte() = {}
+        Select Case Frame(4)
+            Case &H3
+                Answer = Frequency.Concat({CByte(Mode)}).ToArray()
+            Case &H1, &HA
+                If Frame(4) = &HA And Data.All(Function(B) B = 0) Then
+                    Answer = Frequency.Concat({CByte(0)}).ToArray()
+                Else
+                    Tune(Vfo, FromBcd(If(Reversed, Data.Reverse(), Data)) * 10)
+                End If
+            Case &H7, &HFA
+                If Frame(4) = &H7 And Data(0) <> 0 Then
+                    SetMode(Data(0))
+                Else
+                    ReDim Answer(If(Frame(4) = &H7, 0, If(Model = "FT-920", 7, 4)))
+                    Answer(0) = CByte(If(Transmitting, &H80, 0))
+                End If
+            Case &HC
+                SetMode(If((Data(0) Or Data(3)) = &H40, 1, Data(0) Or Data(3)))
+            Case &H8, &H88
+                SetState(CatTx, Frame(4) = &H8, "CAT")
+            Case &HF
+                SetState(CatTx, Data(3) <> 0, "CAT")
+            Case &H10
+                ReDim Answer(If(Model = "FT-920", 27, 15))
+                Answer(If(Model = "FT-1000", 11, 7)) = CByte(If(Model = "FT-920" And Mode = 1, &H40, Mode))
+        End Select
+        Port.Write(Answer, 0, Answer.Length)
     End Sub
 
     Private ReadOnly HrdModes As String() = {"LSB", "USB", "AM", "CW", "FM"}
