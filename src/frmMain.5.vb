@@ -437,6 +437,9 @@ Partial Public Class frmmain
 
     Private Sub LicenseManagerToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LicenseManagerToolStripMenuItem.Click
         frmLicenseManager.ShowDialog()
+        ' An exit from inside the dialog (the exception dialog's) has closed every window, but under
+        ' Mono its quit ended only the dialog's own loop.
+        If IsDisposed Then End
     End Sub
 
     Private Sub VerifyThread_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles VerifyThread.DoWork

@@ -95,15 +95,23 @@ Public Class MainWindowTests
             Assert.Equal(2, Program.NagsShown)
             Assert.True(Program.Main.IsDisposed)
         End Using
-        ' From the licence manager that the trial nag opens: its web link fails here.
-        Using Screen As New OwnScreen()
-            Dim Running As Process = Screen.StartProgram()
-            Screen.ClickButton("Purchase / Manage License Key")
-            Screen.ClickButton("Update Pasword/Email")
-            Screen.FindWindow("^Program Error$")
-            Screen.ClickButton("Close")
-            Assert.True(Running.WaitForExit(20000))
-        End Using
+        ' From the licence manager that the trial nag or Help > License Manager... opens: its web link fails here.
+        For Each FromMainWindow In {False, True}
+            Using Screen As New OwnScreen()
+                Dim Running As Process = Screen.StartProgram()
+                If FromMainWindow Then
+                    Screen.ClickButton("Continue")
+                    Screen.ClickMenu(160, 238, 68)
+                Else
+                    Screen.ClickButton("Purchase / Manage License Key")
+                End If
+                Screen.ClickButton("Update Pasword/Email")
+                Screen.FindWindow("^Program Error$")
+                Screen.ClickButton("Close")
+                If FromMainWindow Then Screen.ClickButton("Continue")
+                Assert.True(Running.WaitForExit(20000))
+            End Using
+        Next
     End Sub
 
     <Fact>

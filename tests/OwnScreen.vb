@@ -64,12 +64,17 @@ Public Class OwnScreen
         Click(FindWindow("^" & Text & "$"))
     End Sub
 
+    ''' <summary>Opens the main window's menu at this place on its strip and clicks the item at that place, as a user does.</summary>
+    Public Sub ClickMenu(ByVal MenuX As Integer, ByVal ItemX As Integer, ByVal ItemY As Integer)
+        Dim Menu As String = FindWindow("^MenuStrip1$")
+        Click(Menu, MenuX, 14)
+        Thread.Sleep(1000)
+        Click(Menu, ItemX, ItemY)
+    End Sub
+
     ''' <summary>Opens the main window's File menu and clicks its Exit item, as a user does.</summary>
     Public Sub ClickFileExit()
-        Dim Menu As String = FindWindow("^MenuStrip1$")
-        Click(Menu, 30, 14)
-        Thread.Sleep(1000)
-        Click(Menu, 63, 75)
+        ClickMenu(30, 63, 75)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
