@@ -503,7 +503,7 @@ Partial Public Class frmmain
                         Return False
                     End If
                 Case RadioType.ToUpper.Contains("FT-857") Or RadioType.ToUpper.Contains("FT-897")
-                    Dim test As Byte() = SendAndReadBytes(New Byte() {&H0, &H0, &H0, &H0, &H7}, 1)
+                    Dim test As Byte() = SendAndReadBytes(New Byte() {&H0, &H0, &H0, &H0, &HF7}, 1)
                     Return If((test(0) And &H80) <> 0, True, False)
                 Case RadioType.ToUpper.Contains("FT-1000")
                     Dim test As Byte() = SendAndReadBytes(New Byte() {&H0, &H0, &H0, &H0, &HFA}, 5)

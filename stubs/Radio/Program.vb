@@ -204,9 +204,8 @@ Module Program
     ''' Yaesu's binary CAT: four data bytes, then the opcode. A frequency is four BCD bytes in tens of
     ''' hertz, the least significant first on the FT-1000 and FT-1000MP; an all-zero 0A reads it. The
     ''' transmit state is bit 7 of the first byte read. 0C takes the mode from the first data byte or
-    ''' the fourth, as the program sends both, and the FT-920 reads and sets USB as 40. 00 00 00 00 07,
-    ''' which the program sends on the FT-857 and FT-897 both to read the transmit state and to set
-    ''' mode 0, is read as the former.
+    ''' the fourth, as the program sends both, and the FT-920 reads and sets USB as 40. 07 sets the
+    ''' mode on the FT-857 and FT-897, and F7 reads their transmit state.
     ''' </summary>
     Private Sub AnswerYaesu(ByVal Frame As Byte())
         Console.WriteLine("CAT " & BitConverter.ToString(Frame))
@@ -224,13 +223,11 @@ Module Program
                 Else
                     Tune(Vfo, FromBcd(If(Reversed, Data.Reverse(), Data)) * 10)
                 End If
-            Case &H7, &HFA
-                If Frame(4) = &H7 And Data(0) <> 0 Then
-                    SetMode(Data(0))
-                Else
-                    ReDim Answer(If(Frame(4) = &H7, 0, If(Model = "FT-920", 7, 4)))
-                    Answer(0) = CByte(If(Transmitting, &H80, 0))
-                End If
+            Case &H7
+                SetMode(Data(0))
+            Case &HF7, &HFA
+                ReDim Answer(If(Frame(4) = &HF7, 0, If(Model = "FT-920", 7, 4)))
+                Answer(0) = CByte(If(Transmitting, &H80, 0))
             Case &HC
                 SetMode(If((Data(0) Or Data(3)) = &H40, 1, Data(0) Or Data(3)))
             Case &H8, &H88
