@@ -12,10 +12,13 @@ Public Class Code
         _sounddevice = SoundDeviceName
         'Must get port info here.
         If CommName <> "" Then
-            _comm.PortName = CommName
+            ' An open port's name can't change, so another port is opened only after it closes.
+            If _comm.IsOpen And _comm.PortName <> CommName Then _comm.Close()
             If _comm.IsOpen = False Then
+                _comm.PortName = CommName
                 _comm.Open()
             End If
         End If
+        Return True
     End Function
 End Class

@@ -89,13 +89,14 @@ Module Vistadll
         SetNoMonitor(CBool(Mid(Settings, Start, comma - Start)), err)
         Start = comma + 1
         comma = InStr(Start, Settings, ",")
-        SetBass(CDbl(Mid(Settings, Start, comma - Start)), err)
+        ' Val reads the period that GetVistaSettings' Str writes, whatever the regional settings.
+        SetBass(Val(Mid(Settings, Start, comma - Start)), err)
         Start = comma + 1
         comma = InStr(Start, Settings, ",")
-        SetMidRange(CDbl(Mid(Settings, Start, comma - Start)), err)
+        SetMidRange(Val(Mid(Settings, Start, comma - Start)), err)
         Start = comma + 1
         comma = InStr(Start, Settings, ",")
-        SetTreble(CDbl(Mid(Settings, Start, comma - Start)), err)
+        SetTreble(Val(Mid(Settings, Start, comma - Start)), err)
         Start = comma + 1
         comma = InStr(Start, Settings, ",")
         SetMicRecordVolume(CInt(Mid(Settings, Start, comma - Start)), err)

@@ -119,7 +119,7 @@ Partial Public Class frmmain
             ButtonsArray = AllButtons.Split(",")
 
             For x = 0 To ButtonsArray.Length - 1
-                If ButtonsArray(x).ToUpper.Contains("TXD") Or ButtonsArray(x).ToUpper.Contains("TX D") Or AllButtons.ToUpper.Contains("TX ALT") Then
+                If ButtonsArray(x).ToUpper.Contains("TXD") Or ButtonsArray(x).ToUpper.Contains("TX D") Or ButtonsArray(x).ToUpper.Contains("TX ALT") Then
                     HRDTxButton = Replace(ButtonsArray(x), " ", "~")
                     Exit For
                 End If
@@ -557,7 +557,7 @@ Partial Public Class frmmain
                             Process.Start(downloadLink)
                             Application.Exit()
                         Catch ex As Exception
-                            End
+                            MsgBox("Error starting " + downloadLink + vbCr + vbCr + ex.Message, MsgBoxStyle.Information, MyProductName)
                         End Try
                     Else
                         MsgBox("Error downloading file.", MsgBoxStyle.Information, MyProductName)

@@ -119,7 +119,7 @@ Partial Class frmSerialPort
         '
         Me.cmbBaudRate.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmbBaudRate.FormattingEnabled = True
-        Me.cmbBaudRate.Items.AddRange(New Object() {"1200", "2400", "4800", "9600", "19200", "38400", "57600", "115000"})
+        Me.cmbBaudRate.Items.AddRange(New Object() {"1200", "2400", "4800", "9600", "19200", "38400", "57600", "115200"})
         Me.cmbBaudRate.Location = New System.Drawing.Point(126, 106)
         Me.cmbBaudRate.Name = "cmbBaudRate"
         Me.cmbBaudRate.Size = New System.Drawing.Size(95, 21)

@@ -210,8 +210,9 @@ Public Class frmSerialPort
                     cmbParity.SelectedItem = "None"
                     cmbFlow.SelectedItem = "None"
                     ' Column 1 of TransmitSignals becomes the CI-V text and is parsed as
-                    ' hexadecimal below.
-                    txtCivAddress.Text = Me.TransmitSignals(cmbSignalTo.SelectedIndex, 1)
+                    ' hexadecimal below. "Ic (Other)" keeps the saved OtherCivAddress that the
+                    ' box already holds.
+                    If Not SignalTo.Contains("Other") Then txtCivAddress.Text = Me.TransmitSignals(cmbSignalTo.SelectedIndex, 1)
 
                 Case SignalTo.Contains("Kenwd")
                     cmbSignalFrom.SelectedItem = "N/A"
@@ -281,6 +282,7 @@ Public Class frmSerialPort
             End If
         Catch ex As Exception
             ErrFlag = True
+            Me.Cursor = Cursors.Default
             Return ErrFlag
         End Try
 
@@ -425,8 +427,12 @@ Public Class frmSerialPort
             SaveSetting(MyAppName, Section, "OtherCivAddress", txtCivAddress.Text)
         End If
 
+        ' Text that is not hexadecimal leaves the address as it was.
         If txtCivAddress.Text <> "" Then
-            frmmain.CIVAddress = Convert.ToByte(txtCivAddress.Text, 16)
+            Try
+                frmmain.CIVAddress = Convert.ToByte(txtCivAddress.Text, 16)
+            Catch ex As Exception
+            End Try
         End If
 
         SaveSetting(MyAppName, Section, cmbSignalTo.SelectedItem, cmbBaudRate.SelectedItem + "," + cmbParity.SelectedItem + "," + cmbDataBits.SelectedItem + "," + cmbStopBits.SelectedItem + "," + cmbFlow.SelectedItem + "," + cmbSignalFrom.SelectedItem + "," + txtCivAddress.Text)
@@ -751,6 +757,7 @@ Public Class frmSerialPort
 
 
         Next
+        TestPort.Close()
 
         frmmain.CatComm.RtsEnable = False
         frmmain.CatComm.DtrEnable = False

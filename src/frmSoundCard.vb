@@ -41,10 +41,10 @@ Public Class frmSoundCard
             cmbSoundDevice.Items.Add(SoundDevices(C).Description)
         Next
 
-        ' The default reads entry 1, so the collection must hold at least two entries. Setting
+        ' The default is entry 1, or none when the collection holds no more than entry 0. Setting
         ' SelectedItem raises SelectedIndexChanged, which FormLoading keeps from recreating the
         ' devices.
-        cmbSoundDevice.SelectedItem = GetSetting(Application.ProductName, "SoundCard", "PlayBack", SoundDevices(1).Description)
+        cmbSoundDevice.SelectedItem = GetSetting(Application.ProductName, "SoundCard", "PlayBack", If(SoundDevices.Count > 1, SoundDevices(1).Description, ""))
 
         Call InitControls()
         FormLoading = False
@@ -69,9 +69,9 @@ Public Class frmSoundCard
             End If
             chkMasterMute.Checked = vistadll.GetMasterMute(RetVal)
             If (RetVal = 0) Then
-                sldWaveVolume.Enabled = True
+                chkMasterMute.Enabled = True
             Else
-                sldWaveVolume.Enabled = False
+                chkMasterMute.Enabled = False
             End If
 
             With frmmain.OutputMixer
@@ -127,9 +127,8 @@ Public Class frmSoundCard
                     MasterMuteDestNumber = .DestNumber
                     MasterMuteSourceNumber = .SourceNumber
                     chkMasterMute.Enabled = True
-                    ' A nonzero value leaves the box unchecked, the reverse of the wave mute,
-                    ' where 1 means checked.
-                    chkMasterMute.Checked = IIf(dwVal <> 0, False, True)
+                    ' A nonzero value is muted, as the handler below writes it.
+                    chkMasterMute.Checked = IIf(dwVal <> 0, True, False)
                 Else
                     chkMasterMute.Enabled = False
                 End If
@@ -146,12 +145,17 @@ Public Class frmSoundCard
                     Dim ControlInfo As Short
                     'Need to find mute control index for wave out
                     ControlInfo = .GetGenericSelect(1024, 31, dwVal)
-                    WaveMuteDest = .DestNumber
-                    WaveMuteSource = .SourceNumber
-                    WaveMuteControlNumber = .ControlNumber
-                    dwVal = .GetControlValue(0)
-                    chkWaveMute.Checked = IIf(dwVal = 1, True, False)
-                    chkWaveMute.Enabled = True
+                    ' With no mute control found, the mixer still stands on the volume control.
+                    If ControlInfo = 0 Then
+                        WaveMuteDest = .DestNumber
+                        WaveMuteSource = .SourceNumber
+                        WaveMuteControlNumber = .ControlNumber
+                        dwVal = .GetControlValue(0)
+                        chkWaveMute.Checked = IIf(dwVal = 1, True, False)
+                        chkWaveMute.Enabled = True
+                    Else
+                        chkWaveMute.Enabled = False
+                    End If
                 Else
                     'Must find TYPE loop back with a volume.. There are several
                     'How to choose.. might have to have a List box..

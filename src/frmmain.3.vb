@@ -737,7 +737,7 @@ Partial Public Class frmmain
             ' second, so stopping can lag by up to a second.
             If isRunning = False Then Exit Do
             'Decrement  time 1 sec each pass, dont go less than 0
-            TimeToId = CType(IIf(TimeToId > 1, TimeToId - 1, TimeToId = 0), Long)
+            TimeToId = CType(IIf(TimeToId > 1, TimeToId - 1, 0), Long)
             ' Integer division splits the seconds for display, e.g. 125 gives minute 2 and second
             ' 5, shown as "Time to Id : 02:05".
             Dim minute As Integer = CType((TimeToId) \ 60, Integer)

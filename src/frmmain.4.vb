@@ -382,8 +382,8 @@ GotMixerControl:
     Private Sub sldPulserLevel_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles sldPulserLevel.Scroll
         SaveSetting(MyProductName, CwSettings, "Pulser Level", (sldPulserLevel.Value))
         lblPulserLevel.Text = sldPulserLevel.Value.ToString
-        FillDsbBuffer(600)
         PulserLevel = sldPulserLevel.Value
+        FillDsbBuffer(600)
     End Sub
 
     Private Sub sldTimeInterval_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles sldTimeInterval.Scroll

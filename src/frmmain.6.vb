@@ -122,7 +122,7 @@ Partial Public Class frmmain
                         System.Diagnostics.Process.Start(DownloadedFile)
                         ExitToolStripMenuItem.PerformClick()
                     Catch ex As Exception
-                        End
+                        MsgBox("Error starting " & DownloadedFile & vbCr & vbCr & ex.Message, MsgBoxStyle.Information, MyProductName)
                     End Try
                 Else
                     MsgBox("Error downloading file.", MsgBoxStyle.Information, MyProductName)

@@ -98,13 +98,10 @@ Namespace Global.MSSMixer100
             Return 0
         End Function
 
-        ''' <summary>
-        ''' Positions the mixer on the mute control of the line of that type; 0 when found. The value
-        ''' is the line's select state, as its caller reads it: nonzero when the line is not muted.
-        ''' </summary>
+        ''' <summary>Positions the mixer on the mute control of the line of that type and gives its value; 0 when found.</summary>
         Public Function GetGenericSelect(ByVal destType As Integer, ByVal lineType As Integer, ByRef value As Short) As Integer
             If Not FindControl(destType, lineType, 1) Then Return 1
-            value = CShort(If(GetControlValue(0) = 0, 1, 0))
+            value = CShort(GetControlValue(0))
             Return 0
         End Function
 

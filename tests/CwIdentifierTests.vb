@@ -92,7 +92,8 @@ Public Class CwIdentifierTests
 
             Program.OnUi(Sub() Program.Main.btnDisabled.PerformClick())
             MelroRix.frmmain.TimeToId = 0
-            Thread.Sleep(2500)
+            ' The count stays at 0.
+            Assert.False(ProgramUnderTest.WaitFor(Function() MelroRix.frmmain.TimeToId <> 0, 2500))
             Assert.Empty(Program.KeyDowns())
         End Using
     End Sub

@@ -63,8 +63,17 @@ Public Class MainWindowTests
         Dim Original, Changed As String
         Dim Mixer As MSSMixer100.MSSMixerCtrl
         Dim Err As Integer
+        Dim Bass As Double
         CwIdentifierTests.DeleteSettings("SoundCard")
+        ' Levels saved with a period are read back as such where the decimal separator is a comma.
+        SaveSetting(ProgramUnderTest.App, "SoundCard", "VistaSettings", "80,False,50,False,50,False,False,False,1.5,0,0,50,50,")
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("de-DE")
         Using Program As New ProgramUnderTest()
+            Globalization.CultureInfo.DefaultThreadCurrentCulture = Nothing
+            If My.Computer.Info.OSVersion.StartsWith("6") Then
+                MelroRix.Vistadll.GetBass(Bass, Err)
+                Assert.Equal(1.5, Bass)
+            End If
             Mixer = Program.Main.OutputMixer
             Original = Mixer.GetMixerState(0)
             Program.OnUi(Sub() Program.Main.SoundCardLevelsToolStripMenuItem.PerformClick())
@@ -81,6 +90,18 @@ Public Class MainWindowTests
         Using Program As New ProgramUnderTest()
             Assert.Equal(Changed, Program.Main.OutputMixer.GetMixerState(0))
             If My.Computer.Info.OSVersion.StartsWith("6") Then Assert.Equal(30, MelroRix.Vistadll.GetMasterVolume(Err))
+        End Using
+        ' On the mixer-control path, a muted master line shows ticked; a click unmutes it.
+        Using Screen As New OwnScreen() With {.KernelRelease = "5.10.0"}
+            Dim Running As Process = Screen.StartProgram("""SoundCard"", ""WaveMixer"", ""30000,30000,1,1,49151,49151,0,0""")
+            Screen.ClickButton("Continue")
+            Screen.ClickMenu(80, 142, 62)
+            Screen.Click(Screen.FindWindow("^Sound Device Levels$"), 420, 47)
+            Screen.ClickButton("Close")
+            Screen.ClickFileExit()
+            Screen.ClickButton("Continue")
+            Assert.True(Running.WaitForExit(20000))
+            Assert.Contains("30000,30000,0,0,49151,49151,0,0", IO.File.ReadAllText(IO.Path.Combine(Screen.Home, ".mono/registry/CurrentUser/software/vb and vba program settings", ProgramUnderTest.App.ToLower(), "soundcard/values.xml")))
         End Using
     End Sub
 

@@ -8,6 +8,8 @@ Public Class OwnScreen
     Public ReadOnly Home As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName
     Private ReadOnly Display As String
     Private ReadOnly Started As New List(Of Process)
+    ''' <summary>When set, what starts here reads this kernel release as its OS version (../shared/tools/uname.c).</summary>
+    Public KernelRelease As String
 
     Public Sub New()
         Dim Number As Integer = 200
@@ -24,6 +26,10 @@ Public Class OwnScreen
         Info.EnvironmentVariables("HOME") = Home
         Info.EnvironmentVariables("DISPLAY") = Display
         Info.EnvironmentVariables("MONO_IOMAP") = "all"
+        If KernelRelease IsNot Nothing Then
+            Info.EnvironmentVariables("LD_PRELOAD") = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "uname.so")
+            Info.EnvironmentVariables("UNAME_RELEASE") = KernelRelease
+        End If
         Return Info
     End Function
 

@@ -153,6 +153,16 @@ Public Class SerialPortTests
             Program.OnUi(Sub() Dialog.cmdTest.PerformClick())
             Assert.True(ProgramUnderTest.WaitFor(Function() Radio.Printed("RX (CAT)") AndAlso Program.KeyDowns().Count = 1))
             Assert.True(Connected(Program, "Connected to Kenwd via /dev/ttyUSB3"))
+
+            ' "Ic (Other)" takes the address the user typed for it; typing a letter that is not hexadecimal leaves it.
+            SaveSetting(App, "SerialPort", "OtherCivAddress", "5e")
+            Program.OnUi(Sub()
+                             Dialog.cmbSignalTo.SelectedItem = "Ic (Other)"
+                             ProgramUnderTest.Raise(Dialog.cmbSignalTo, "OnDropDownClosed")
+                             Dialog.txtCivAddress.Text = "5g"
+                             ProgramUnderTest.Raise(Dialog.txtCivAddress, "OnKeyUp", New KeyEventArgs(Keys.G))
+                         End Sub)
+            Assert.Equal(CByte(&H5E), MelroRix.frmmain.CIVAddress)
         End Using
     End Sub
 

@@ -39,7 +39,7 @@ Public Class UpdateTests
     End Sub
 
     <Fact>
-    Public Sub ANewerVersionIsDownloadedHandedOnAndTheProgramExits()
+    Public Sub ANewerVersionIsDownloadedAndASetupThatDoesNotStartIsReported()
         Using Screen As New OwnScreen(), Server As Process = StartServer(RadioUnderTest.Stub("UpdateServer/files"))
             Try
                 Dim Program As Process = Screen.StartProgram()
@@ -50,6 +50,10 @@ Public Class UpdateTests
                 Thread.Sleep(1000)
                 Screen.Click(Main, 248, 113)
                 Screen.ClickButton("Yes")
+                ' The stand-in setup program is no program that Mono starts: its message, then the program goes on.
+                Screen.ClickButton("OK")
+                Screen.ClickFileExit()
+                Screen.ClickButton("Continue")
                 Assert.True(Program.WaitForExit(20000))
             Finally
                 Server.Kill()

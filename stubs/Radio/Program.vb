@@ -300,7 +300,7 @@ Module Program
             Case "get radio"
                 Return Name
             Case "get buttons"
-                Return "ATT,NB,TX,TX Data,Tune"
+                Return "ATT,NB,TX,TX Data,TX Alt,Tune"
             Case "get dropdowns"
                 Return "AGC,Mode,Filter"
             Case "get dropdown-list"
