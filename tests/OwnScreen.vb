@@ -27,7 +27,7 @@ Public Class OwnScreen
         Info.EnvironmentVariables("DISPLAY") = Display
         Info.EnvironmentVariables("MONO_IOMAP") = "all"
         If KernelRelease IsNot Nothing Then
-            Info.EnvironmentVariables("LD_PRELOAD") = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "uname.so")
+            Info.EnvironmentVariables("LD_PRELOAD") = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "uname.so") & " " & Info.EnvironmentVariables("LD_PRELOAD")
             Info.EnvironmentVariables("UNAME_RELEASE") = KernelRelease
         End If
         Return Info
