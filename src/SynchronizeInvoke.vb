@@ -33,7 +33,7 @@ Public Module SynchronizeInvoke
             ctrl.Text = ctrl.Text + v + vbCrLf
         End If
     End Sub
-    Public Delegate Sub ChangeEnableDelegate(ByVal Crtle As System.Windows.Forms.Control, ByVal v As Boolean)
+    Public Delegate Sub ChangeEnableDelegate(ByVal ctrl As System.Windows.Forms.Control, ByVal v As Boolean)
     Public Sub ChangeEnableValue(ByVal ctrl As System.Windows.Forms.Control, ByVal v As Boolean)
         ' Any failure, on either thread, is swallowed.
         Try
@@ -45,7 +45,7 @@ Public Module SynchronizeInvoke
         Catch
         End Try
     End Sub
-    Public Delegate Sub ChangeRadioCheckedDelegate(ByVal Crtl As System.Windows.Forms.Control, ByVal v As Boolean)
+    Public Delegate Sub ChangeRadioCheckedDelegate(ByVal ctrl As System.Windows.Forms.Control, ByVal v As Boolean)
     Public Sub ChangeRadioChecked(ByVal ctrl As System.Windows.Forms.RadioButton, ByVal v As Boolean)
         If ctrl.InvokeRequired Then
             ' Unlike the text helpers, exceptions here reach the caller.
@@ -54,7 +54,7 @@ Public Module SynchronizeInvoke
             ctrl.Checked = v
         End If
     End Sub
-    Public Delegate Sub ChangeForeColorDelegate(ByVal Crtl As System.Windows.Forms.Control, ByVal v As System.Drawing.Color)
+    Public Delegate Sub ChangeForeColorDelegate(ByVal ctrl As System.Windows.Forms.Control, ByVal v As System.Drawing.Color)
     Public Sub ChangeForeColor(ByVal ctrl As System.Windows.Forms.Control, ByVal v As System.Drawing.Color)
         If ctrl.InvokeRequired Then
             ctrl.Invoke(New ChangeForeColorDelegate(AddressOf ChangeForeColor), New Object() {ctrl, v})
@@ -62,7 +62,7 @@ Public Module SynchronizeInvoke
             ctrl.ForeColor = v
         End If
     End Sub
-    Public Delegate Sub ChangeProgressBarStyleDelegate(ByVal Crtl As System.Windows.Forms.Control, ByVal v As Integer)
+    Public Delegate Sub ChangeProgressBarStyleDelegate(ByVal ctrl As System.Windows.Forms.Control, ByVal v As Integer)
     Public Delegate Sub ChangeValueDelegate(ByVal ctrl As System.Windows.Forms.ProgressBar, ByVal v As Integer)
     Public Sub ChangeValue(ByVal ctrl As System.Windows.Forms.ProgressBar, ByVal v As Integer)
         If ctrl.InvokeRequired Then
@@ -80,7 +80,7 @@ Public Module SynchronizeInvoke
             ctrl.Style = CType(v, ProgressBarStyle)
         End If
     End Sub
-    Public Delegate Sub ChangeSliderValueDelegate(ByVal Crtl As System.Windows.Forms.TrackBar, ByVal v As Int64)
+    Public Delegate Sub ChangeSliderValueDelegate(ByVal ctrl As System.Windows.Forms.TrackBar, ByVal v As Int64)
     Public Sub ChangeSliderValue(ByVal ctrl As System.Windows.Forms.TrackBar, ByVal v As Int64)
         If ctrl.InvokeRequired Then
             ctrl.Invoke(New ChangeSliderValueDelegate(AddressOf ChangeSliderValue), New Object() {ctrl, v})
@@ -89,7 +89,7 @@ Public Module SynchronizeInvoke
             ctrl.Value = v
         End If
     End Sub
-    Public Delegate Sub ChangeMenuEnableValueDelegate(ByVal Crtl As System.Windows.Forms.MenuStrip, ByVal v As Int64)
+    Public Delegate Sub ChangeMenuEnableValueDelegate(ByVal ctrl As System.Windows.Forms.MenuStrip, ByVal v As Int64)
     Public Sub ChangeMenuEnable(ByVal ctrl As System.Windows.Forms.MenuStrip, ByVal v As Integer)
         If ctrl.InvokeRequired Then
             ctrl.Invoke(New ChangeMenuEnableValueDelegate(AddressOf ChangeMenuEnable), New Object() {ctrl, v})

@@ -53,7 +53,7 @@ Partial Class frmSerialPort
         Me.chkRtsOnCts = New System.Windows.Forms.CheckBox()
         Me.Label9 = New System.Windows.Forms.Label()
         Me.cmbPollingTime = New System.Windows.Forms.ComboBox()
-        Me.lblCivAddess = New System.Windows.Forms.Label()
+        Me.lblCivAddress = New System.Windows.Forms.Label()
         Me.txtCivAddress = New System.Windows.Forms.TextBox()
         Me.cmdTest = New System.Windows.Forms.Button()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
@@ -249,7 +249,7 @@ Partial Class frmSerialPort
         Me.GroupBox1.Controls.Add(Me.chkRtsOnCts)
         Me.GroupBox1.Controls.Add(Me.Label9)
         Me.GroupBox1.Controls.Add(Me.cmbPollingTime)
-        Me.GroupBox1.Controls.Add(Me.lblCivAddess)
+        Me.GroupBox1.Controls.Add(Me.lblCivAddress)
         Me.GroupBox1.Controls.Add(Me.txtCivAddress)
         Me.GroupBox1.Controls.Add(Me.cmdTest)
         Me.GroupBox1.Controls.Add(Me.cmbSerialPort)
@@ -392,15 +392,15 @@ Partial Class frmSerialPort
         Me.cmbPollingTime.Size = New System.Drawing.Size(95, 21)
         Me.cmbPollingTime.TabIndex = 11
         '
-        'lblCivAddess
+        'lblCivAddress
         '
-        Me.lblCivAddess.AutoSize = True
-        Me.lblCivAddess.Location = New System.Drawing.Point(251, 55)
-        Me.lblCivAddess.Name = "lblCivAddess"
-        Me.lblCivAddess.Size = New System.Drawing.Size(84, 13)
-        Me.lblCivAddess.TabIndex = 18
-        Me.lblCivAddess.Text = "Icom CIV Addr : "
-        Me.lblCivAddess.TextAlign = System.Drawing.ContentAlignment.TopRight
+        Me.lblCivAddress.AutoSize = True
+        Me.lblCivAddress.Location = New System.Drawing.Point(251, 55)
+        Me.lblCivAddress.Name = "lblCivAddress"
+        Me.lblCivAddress.Size = New System.Drawing.Size(84, 13)
+        Me.lblCivAddress.TabIndex = 18
+        Me.lblCivAddress.Text = "Icom CIV Addr : "
+        Me.lblCivAddress.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'txtCivAddress
         '
@@ -688,7 +688,7 @@ Partial Class frmSerialPort
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents cmdTest As System.Windows.Forms.Button
-    Friend WithEvents lblCivAddess As System.Windows.Forms.Label
+    Friend WithEvents lblCivAddress As System.Windows.Forms.Label
     Friend WithEvents txtCivAddress As System.Windows.Forms.TextBox
     Friend WithEvents cmbPollingTime As System.Windows.Forms.ComboBox
     Friend WithEvents Label9 As System.Windows.Forms.Label

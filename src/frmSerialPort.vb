@@ -306,7 +306,7 @@ Public Class frmSerialPort
     ''' <summary>
     ''' Runs on DropDownClosed, so only on a user pick, not when SelectedItem is set from code.
     ''' </summary>
-    Private Sub cmbSignalTo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbSignalTo.DropDownClosed
+    Private Sub cmbSignalTo_DropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbSignalTo.DropDownClosed
 
         SaveSetting(MyAppName, Section, "SignalTo", cmbSignalTo.SelectedItem)
 
@@ -316,11 +316,11 @@ Public Class frmSerialPort
         ' Only "Ic (Other)" lets the user type a CI-V address. Every other radio uses the table
         ' value.
         If cmbSignalTo.SelectedItem.Contains("Other") Then
-            lblCivAddess.Enabled = True
+            lblCivAddress.Enabled = True
             txtCivAddress.Enabled = True
             txtCivAddress.Text = GetSetting(MyAppName, Section, "OtherCivAddress", "")
         Else
-            lblCivAddess.Enabled = False
+            lblCivAddress.Enabled = False
             txtCivAddress.Enabled = False
             txtCivAddress.Text = Me.TransmitSignals(cmbSignalTo.SelectedIndex, 1).ToUpper
         End If
@@ -344,7 +344,7 @@ Public Class frmSerialPort
 
     End Sub
 
-    Private Sub cmbBaudRate_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbBaudRate.DropDownClosed, cmbDataBits.DropDownClosed, cmbFlow.DropDownClosed, cmbParity.DropDownClosed, cmbSignalFrom.DropDownClosed, cmbStopBits.DropDownClosed
+    Private Sub cmbBaudRate_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbBaudRate.DropDownClosed, cmbDataBits.DropDownClosed, cmbFlow.DropDownClosed, cmbParity.DropDownClosed, cmbSignalFrom.DropDownClosed, cmbStopBits.DropDownClosed
 
         ' Late-bound access on sender, so this relies on Option Strict being off.
         If sender.name <> "cmbFlow" And sender.name <> "cmbParity" Then
@@ -359,7 +359,7 @@ Public Class frmSerialPort
 
     End Sub
 
-    Private Sub cmbSerialPort_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSerialPort.DropDownClosed
+    Private Sub cmbSerialPort_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSerialPort.DropDownClosed
 
         If cmbSerialPort.SelectedIndex = -1 Then
             Exit Sub
@@ -416,7 +416,7 @@ Public Class frmSerialPort
 
     End Sub
 
-    Private Sub txtCivAddress_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCivAddress.KeyUp
+    Private Sub txtCivAddress_KeyUp(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCivAddress.KeyUp
 
 
         ' A disabled box holds a table address, saved as CivAddr. An enabled box is the user's
@@ -441,14 +441,14 @@ Public Class frmSerialPort
 
     End Sub
 
-    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbPollingTime.SelectedIndexChanged
+    Private Sub cmbPollingTime_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbPollingTime.SelectedIndexChanged
 
         SaveSetting(MyAppName, Section, "PollingTime", cmbPollingTime.SelectedItem)
         frmmain.PollingTime = Convert.ToInt32(cmbPollingTime.SelectedItem)
 
     End Sub
 
-    Private Sub cmbInterfacePower_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbInterfacePower.DropDownClosed
+    Private Sub cmbInterfacePower_DropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbInterfacePower.DropDownClosed
 
         SaveSetting(MyAppName, Section, "InterfacePower", cmbInterfacePower.SelectedItem)
         SetControls()
@@ -501,7 +501,7 @@ Public Class frmSerialPort
 
     End Sub
 
-    Private Sub cmbDtrPort_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDtrPort.DropDownClosed
+    Private Sub cmbDtrPort_DropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDtrPort.DropDownClosed
 
         If cmbDtrPort.SelectedIndex = -1 Then
             Exit Sub
@@ -645,7 +645,7 @@ Public Class frmSerialPort
 
     End Sub
 
-    Private Sub chkUseCatPort_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkUseCatPort.Click
+    Private Sub chkUseCatPort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkUseCatPort.Click
 
         SaveSetting(MyAppName, "SerialPort", "UseCatPort", chkUseCatPort.Checked)
 
@@ -681,7 +681,7 @@ Public Class frmSerialPort
 
     End Sub
 
-    Private Sub cmbCatPort_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbCatPort.DropDownClosed
+    Private Sub cmbCatPort_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbCatPort.DropDownClosed
 
         If cmbCatPort.SelectedIndex = -1 Then
             Exit Sub
@@ -805,8 +805,8 @@ Public Class frmSerialPort
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
 
-        Dim f As New Form
-        Help.ShowHelp(f, Application.StartupPath & "\CwIdentifier2012.chm", HelpNavigator.TopicId, "40")
+        Dim NewForm As New Form
+        Help.ShowHelp(NewForm, Application.StartupPath & "\CwIdentifier2012.chm", HelpNavigator.TopicId, "40")
 
     End Sub
 

@@ -15,22 +15,19 @@ Public Class frmSmallClock
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        Dim mystr As String
-        Dim meminutes As Integer
-        Dim mesec As Integer
-        meminutes = frmmain.TimeToId \ 60
-        mesec = Convert.ToInt32(frmmain.TimeToId) Mod 60
+        Dim minutes As Integer
+        Dim seconds As Integer
+        minutes = frmmain.TimeToId \ 60
+        seconds = frmmain.TimeToId Mod 60
         ' Mod keeps the sign of TimeToId, so an overdue count (-5 gives -5) shows 00 seconds.
-        If mesec < 0 Then mesec = 0
-        mystr = Format(meminutes, "00") & ":" & Format(mesec, "00")
-        lblClock.Text = mystr
+        If seconds < 0 Then seconds = 0
+        lblClock.Text = Format(minutes, "00") & ":" & Format(seconds, "00")
     End Sub
 
     ''' <summary>
-    ''' Despite the name, this handles DoubleClick; it only sets ManualSend for the main window to
-    ''' act on.
+    ''' Only sets ManualSend for the main window to act on.
     ''' </summary>
-    Private Sub lblClock_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblClock.DoubleClick
+    Private Sub lblClock_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblClock.DoubleClick
         frmmain.ManualSend = True
     End Sub
 End Class

@@ -51,15 +51,15 @@ Partial Public Class frmmain
 
             Cursor.Current = Cursors.WaitCursor
 
-            Dim VERSION_URL As WebRequest = WebRequest.Create("http://www.vendor.example/ider2012/iderversion.txt")
+            Dim VersionRequest As WebRequest = WebRequest.Create("http://www.vendor.example/ider2012/iderversion.txt")
 
-            Dim VERSION_INFO_RESPONSE As WebResponse = VERSION_URL.GetResponse
-            Dim VERSION_DOWNLOAD_STREAM As Stream = VERSION_INFO_RESPONSE.GetResponseStream
-            Dim VERSION_READER As New StreamReader(VERSION_DOWNLOAD_STREAM)
+            Dim VersionResponse As WebResponse = VersionRequest.GetResponse
+            Dim VersionStream As Stream = VersionResponse.GetResponseStream
+            Dim VersionReader As New StreamReader(VersionStream)
 
-            VersionData = VERSION_READER.ReadToEnd
-            VERSION_READER.Close()
-            VERSION_DOWNLOAD_STREAM.Close()
+            VersionData = VersionReader.ReadToEnd
+            VersionReader.Close()
+            VersionStream.Close()
 
             Cursor.Current = Cursors.Default
 

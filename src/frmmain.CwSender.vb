@@ -12,11 +12,11 @@ Partial Public Class frmmain
     Private Sub cmdPulser_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPulser.Click
         If cmdPulser.Text = "Start" Then
             isCwIder = False
-            InteruptPulser = False
+            InterruptPulser = False
             ManualSend = True
             cmdPulser.Text = "Stop"
         Else
-            InteruptPulser = True
+            InterruptPulser = True
             If chkPulserSendId.Checked Then
                 isCwIder = True
                 cmdPulser.Enabled = False
@@ -190,37 +190,37 @@ GotMixerControl:
     Private Sub FillDsbBuffer(ByVal Frequency As Double)
         If dsb Is Nothing Then Exit Sub
         Dim SoundData(dsb.Caps.BufferBytes \ 2 - 1) As Short
-        Dim i As Double
-        Dim w As Double = 2 * Math.PI
+        Dim Sample As Double
+        Dim TwoPi As Double = 2 * Math.PI
         Dim scale As Double
-        Dim iArg As Double
-        Dim ival As Double = 0
+        Dim Phase As Double
+        Dim SampleIndex As Integer = 0
 
         If isCwIder Then
-            scale = CDbl(IdLevel) / 200.0
+            scale = IdLevel / 200.0
         Else
-            scale = CDbl(PulserLevel) / 100.0
+            scale = PulserLevel / 100.0
         End If
 
 
-        For ival = 0 To dsb.Caps.BufferBytes \ 2 - 1
+        For SampleIndex = 0 To dsb.Caps.BufferBytes \ 2 - 1
 
-            i = scale * Math.Sin(iArg)
+            Sample = scale * Math.Sin(Phase)
             ' scale above 1.0 would push the sample past the Short range and CShort would throw.
             ' IdLevel must stay within 0..200 and PulserLevel within 0..100.
-            SoundData(CInt(ival)) = CShort(i * 32767)
+            SoundData(SampleIndex) = CShort(Sample * 32767)
             ' Phase advances 2*pi*Frequency/16000 per sample. The 10240-byte buffer holds 5120
             ' samples, 0.32 s at 16000/s. A multiple of 25 Hz fits whole cycles in the loop: 25 Hz
             ' gives 8, 600 Hz gives 192.
-            iArg += (w * Frequency / CDbl(16000))
+            Phase += (TwoPi * Frequency / 16000)
 
-        Next ival
+        Next SampleIndex
         dsb.Write(0, SoundData, LockFlag.None)
     End Sub
 
     Private Sub SendOutCode()
-        Dim CodeArray As Integer
-        Dim I, ONTime, OffTime As Integer
+        Dim CharIndex As Integer
+        Dim OnTime, OffTime As Integer
 
         While isRunning
             IsSending = False
@@ -240,9 +240,9 @@ GotMixerControl:
                 dsb.Play(0, BufferPlayFlags.Looping)
                 SynchronizeInvoke.ChangeEnableValue(cmdSend, False)
                 CodeBuffer = txtCallSign.Text
-                For CodeArray = 0 To CodeBuffer.Length - 1
-                    SendCharactor(GetCodeElement(CodeBuffer.Substring(CodeArray, 1)))
-                Next CodeArray
+                For CharIndex = 0 To CodeBuffer.Length - 1
+                    SendCharacter(GetCodeElement(CodeBuffer.Substring(CharIndex, 1)))
+                Next CharIndex
 
                 TimeToId = CalculateIDTime()
 
@@ -257,19 +257,19 @@ GotMixerControl:
                 dsb.SetCurrentPosition(0)
                 dsb.Volume = -10000
                 dsb.Play(0, BufferPlayFlags.Looping)
-                ' InteruptPulser is polled once per pulse, so Stop takes effect after at most one
+                ' InterruptPulser is polled once per pulse, so Stop takes effect after at most one
                 ' period.
-                While InteruptPulser = False
-                    OffTime = 40
-                    ' The 40 ms key-down time is held in OffTime, and ONTime is the key-up gap
-                    ' that follows it. At DutyCycle 25 the gap is 40*4-40 = 120 ms, a 160 ms
-                    ' period. DutyCycle 0 makes this Infinity and CInt throws, and 100 gives no
+                While InterruptPulser = False
+                    OnTime = 40
+                    ' The 40 ms key-down time OnTime is followed by the key-up gap OffTime. At
+                    ' DutyCycle 25 the gap is 40*4-40 = 120 ms, a 160 ms period. DutyCycle 0
+                    ' makes this Infinity and CInt throws, and 100 gives no
                     ' gap.
-                    ONTime = CInt(OffTime * (100.0 / DutyCycle) - OffTime)
+                    OffTime = CInt(OnTime * (100.0 / DutyCycle) - OnTime)
                     CWKeyRadio(True)
-                    Thread.Sleep(OffTime)
+                    Thread.Sleep(OnTime)
                     CWKeyRadio(False)
-                    Thread.Sleep(ONTime)
+                    Thread.Sleep(OffTime)
                 End While
             End If
             IsSending = False
@@ -278,8 +278,8 @@ GotMixerControl:
         SendOutCodeThread.Abort()
     End Sub
 
-    Private Sub SendCharactor(ByVal c As String)
-        Dim CodeString, DitTime As Integer
+    Private Sub SendCharacter(ByVal c As String)
+        Dim ElementIndex, DitTime As Integer
         Static SlashMinus As Boolean = False
 
         'calculating Speed Time
@@ -299,13 +299,13 @@ GotMixerControl:
             SlashMinus = False
             Exit Sub
         Else
-            For CodeString = 0 To c.Length - 1
+            For ElementIndex = 0 To c.Length - 1
                 CWKeyRadio(True)
-                If c(CodeString) = "-" Then Thread.Sleep(DitTime * 3)
-                If c(CodeString) = "." Then Thread.Sleep(DitTime)
+                If c(ElementIndex) = "-" Then Thread.Sleep(DitTime * 3)
+                If c(ElementIndex) = "." Then Thread.Sleep(DitTime)
                 CWKeyRadio(False)
                 Thread.Sleep(DitTime)
-            Next CodeString
+            Next ElementIndex
         End If
 
         ' This adds three dits after the one-dit gap that followed the last element. It is skipped
@@ -472,7 +472,7 @@ GotMixerControl:
         Dim Msg As String
         Dim PrimaryPort As String
         Dim PortNames() As String
-        Dim UseHRD As Boolean
+        Dim PrimaryPortNeeded As Boolean
 
         'first shut down all serial ports and check for valid devices
         SyncLock (SerialPortLock)
@@ -518,12 +518,12 @@ GotMixerControl:
         'HRD not selected sort all ports and check for needed ports
         Array.Sort(PortNames)
         Msg = ""
-        UseHRD = False
+        PrimaryPortNeeded = False
 
         If GetSetting(MyProductName, "SerialPort", "SignalTo", "RTS").ToString.Contains("HRD") = False Then 'DtrCom port is needed for DTR if selected
-            ' Here UseHRD marks the primary port as needed. It is set again below for DTR keying
-            ' and for the virtual port pair.
-            UseHRD = True
+            ' The primary port is needed. It is also needed below for DTR keying and for the
+            ' virtual port pair.
+            PrimaryPortNeeded = True
         Else
             If OpenHRDport(False) = False Then Return False
         End If
@@ -534,16 +534,16 @@ GotMixerControl:
 
         If GetSetting(MyProductName, "SerialPort", "UseAudioCode", CStr(True)) = False And GetSetting(MyProductName, "SerialPort", "UseSamePort", CStr(True)) = True Then 'Comm port is needed for DTR if selected
             Msg = "Primary Serial Port is required because you selected to use the DTR pin on the Primary Serial Port for Code Generation." & vbCr & vbCr
-            UseHRD = True
+            PrimaryPortNeeded = True
         End If
 
         If GetSetting(MyProductName, "SerialPort", "UseCatPort", CStr(False)) = True Then
-            UseHRD = True
+            PrimaryPortNeeded = True
             Msg = Msg & "Primary Serial Port is required because you selected to use a pair of Virtual Ports with the Primary Serial Port" & vbCr & vbCr
         End If
 
         'check if main is required, or if it already hs valid port
-        If UseHRD = True And PrimaryPort <> "No Comm" Then
+        If PrimaryPortNeeded = True And PrimaryPort <> "No Comm" Then
             Try
                 Comm.PortName = GetSetting(MyProductName, "SerialPort", "PrimaryPort", PortNames(0))
                 ' The in-use text is added before Open so that it appears in the message if Open

@@ -8,8 +8,8 @@ Partial Public Class frmmain
     Inherits System.Windows.Forms.Form
 
     Public Function VerifyConnection() As Boolean
-        Dim _sett As String = GetSetting(MyProductName, "SerialPort", "PrimaryPort", "")
-        If _sett = "No Comm" Then
+        Dim PrimaryPort As String = GetSetting(MyProductName, "SerialPort", "PrimaryPort", "")
+        If PrimaryPort = "No Comm" Then
             ChangeText(lblConnected, "No Serial Port")
             Return True
         End If
@@ -44,7 +44,7 @@ Partial Public Class frmmain
         Return True
     End Function
 
-    Public Function OpenHRDport(Optional ByVal SurpressMessages As Boolean = False) As Boolean
+    Public Function OpenHRDport(Optional ByVal SuppressMessages As Boolean = False) As Boolean
 
         Try
             If Not client Is Nothing And client.Connected Then
@@ -62,7 +62,7 @@ Partial Public Class frmmain
 
         Catch ex As Exception
 
-            If Not SurpressMessages Then
+            If Not SuppressMessages Then
                 MsgBox("Unable to establish connection to HRD IP Server" + vbCr + vbCr + _
                     "Make sure HRD is running and the IP Server is running." + vbCr + vbCr + _
                     "IP Server setup is under 'Tools->IP Server' in HRD", MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, MyProductName)
@@ -77,7 +77,7 @@ Partial Public Class frmmain
 
         If HRDContext.Length <= 3 Then
             HRDId = "HRD IP Server"
-            If Not SurpressMessages Then
+            If Not SuppressMessages Then
                 MsgBox("Appears HRD is running, but not connected to a radio.", MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, MyProductName)
             End If
             Return False
@@ -86,7 +86,7 @@ Partial Public Class frmmain
         HRDId = SendAndReceiveHRD("get id")
 
         If HRDId = "" Then
-            If Not SurpressMessages Then
+            If Not SuppressMessages Then
                 MsgBox("Error obtaining a 'ID' from HRD", MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, MyProductName)
             End If
             Return False
@@ -95,7 +95,7 @@ Partial Public Class frmmain
         HRDRadio = SendAndReceiveHRD(HRDContext + "get radio")
 
         If HRDRadio = "" Then
-            If Not SurpressMessages Then
+            If Not SuppressMessages Then
                 MsgBox("Unable to determime Radio Model from HRD", MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, MyProductName)
             End If
             Return False
@@ -110,7 +110,7 @@ Partial Public Class frmmain
 
         If GetSetting(MyProductName, "SerialPort", "UsbAudio", False) Then
             If Not AllButtons.ToUpper.Contains("TX D") And Not AllButtons.ToUpper.Contains("TXD") And Not AllButtons.ToUpper.Contains("TX ALT") Then
-                If Not SurpressMessages Then
+                If Not SuppressMessages Then
                     MsgBox("Unable to find a 'TX Data' button in HRD", MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, MyProductName)
                 End If
                 Return False
@@ -128,7 +128,7 @@ Partial Public Class frmmain
         Else
             'Get the TX Button Text
             If Not AllButtons.Contains("TX") Then
-                If Not SurpressMessages Then
+                If Not SuppressMessages Then
                     MsgBox("Unable to find a 'TX' button in HRD", MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, MyProductName)
                 End If
                 Return False
@@ -146,11 +146,11 @@ Partial Public Class frmmain
 
         If GetSetting(MyProductName, "SerialPort", "UseAudioCode", True) = True Then Return True
 
-        Dim All_DD = SendAndReceiveHRD(HRDContext + "get dropdowns")
+        Dim AllDropdowns = SendAndReceiveHRD(HRDContext + "get dropdowns")
 
         'Get The Mode ComboName
-        If Not All_DD.Contains("Mode") Then
-            If Not SurpressMessages Then
+        If Not AllDropdowns.Contains("Mode") Then
+            If Not SuppressMessages Then
                 MsgBox("Unable to find a 'Mode' dropdown in HRD", MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, MyProductName)
             End If
             Return False
@@ -158,7 +158,7 @@ Partial Public Class frmmain
 
         Dim Dropdowns() As String
 
-        Dropdowns = All_DD.Split(",")
+        Dropdowns = AllDropdowns.Split(",")
 
         For x = 0 To Dropdowns.Length - 1
             If Dropdowns(x).Contains("Mode") Then
@@ -193,7 +193,7 @@ Partial Public Class frmmain
             End Try
 
             Dim bytes(8192) As Byte
-            Dim NumberOfByetsRead As Integer = 0
+            Dim NumberOfBytesRead As Integer = 0
 
             Dim numberOfloops As Integer
 
@@ -206,7 +206,7 @@ Partial Public Class frmmain
                     Threading.Thread.Sleep(20)
                 Loop
 
-                If clientStream.DataAvailable Then NumberOfByetsRead = clientStream.Read(bytes, 0, bytes.Length - 1)
+                If clientStream.DataAvailable Then NumberOfBytesRead = clientStream.Read(bytes, 0, bytes.Length - 1)
 
             Catch ex As Exception
                 Return ""
@@ -378,7 +378,7 @@ Partial Public Class frmmain
         frmAbout.ShowDialog()
     End Sub
 
-    Private Sub ShowSmallClockToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowSmallClockToolStripMenuItem.CheckedChanged
+    Private Sub ShowSmallClockToolStripMenuItem_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowSmallClockToolStripMenuItem.CheckedChanged
         If sender.checked Then
             frmSmallClock.Show()
         Else

@@ -78,7 +78,7 @@ Partial Public Class frmmain
 
         SaveSetting(MyProductName, "Windows", "ShowSmallClock", SmallClockShowing)
         IsSending = False
-        InteruptPulser = True
+        InterruptPulser = True
         ' Stop flags are set and the sender thread is woken before anything is disposed. The 200
         ' ms sleep lets worker loops see isRunning = False before their ports and sound devices go
         ' away.
@@ -323,14 +323,14 @@ Partial Public Class frmmain
 
         Dim FrequencyShift As Integer
         Dim KeyOption As String
-        Dim Tmp As String = ""
+        Dim RadioFrequency As String = ""
         Dim Mode As String = ""
 
         TxByte = GetTxStatus()
-        Tmp = GetSetFrequency(False, "")
+        RadioFrequency = GetSetFrequency(False, "")
         ' A CAT radio on a configured port that returns no usable frequency cannot be keyed this
         ' way, so manual sending is reset and the Send button re-enabled.
-        If (Tmp = "" Or Tmp = "0" Or Not IsNumeric(Tmp)) And Not PortSignalTo.Contains("RTS") And _
+        If (RadioFrequency = "" Or RadioFrequency = "0" Or Not IsNumeric(RadioFrequency)) And Not PortSignalTo.Contains("RTS") And _
             Not PortSignalTo.Contains("DTR") And Not PortName = "No Comm" Then
             'Disable the send code
             ManualSend = False
@@ -343,21 +343,21 @@ Partial Public Class frmmain
             SyncLock SerialPortLock
                 ' Only reconnects when no frequency could be read. The 3 second sleep after a
                 ' failed open keeps reconnect attempts from running back to back.
-                If Tmp = "" Then
-                    BuildConnectionString(Tmp <> "", PortSignalTo)
+                If RadioFrequency = "" Then
+                    BuildConnectionString(RadioFrequency <> "", PortSignalTo)
                     If Not OpenHRDport(True) Then
                         Thread.Sleep(3000)
                     End If
                 End If
             End SyncLock
-            BuildConnectionString(Tmp <> "", PortSignalTo)
-            If Tmp = "" Then Exit Sub
+            BuildConnectionString(RadioFrequency <> "", PortSignalTo)
+            If RadioFrequency = "" Then Exit Sub
         ElseIf PortSignalTo.Contains("RTS") Or PortSignalTo.Contains("DTR") Then
             BuildConnectionString(Comm.IsOpen, PortSignalTo)
             If Not Comm.IsOpen Then Exit Sub
         Else
-            BuildConnectionString(Tmp <> "", PortSignalTo)
-            If Tmp = "" Then Exit Sub
+            BuildConnectionString(RadioFrequency <> "", PortSignalTo)
+            If RadioFrequency = "" Then Exit Sub
         End If
 
         Mode = GetSetMode(False)
@@ -377,7 +377,7 @@ Partial Public Class frmmain
         ' Fires on any change of transmit state since the last poll, in either direction, or when
         ' an on-time/on-tens countdown has run out, or on manual send. SendId or ManualSend must
         ' also agree before anything is keyed.
-        If (TxByte <> f Or (KeyOption = "OnTime" And TimeToId < 1) Or _
+        If (TxByte <> PreviousTxByte Or (KeyOption = "OnTime" And TimeToId < 1) Or _
             (KeyOption = "OnTens" And TimeToId < 1) Or ManualSend) AndAlso (SendId(TxByte) Or ManualSend) Then
             ' Captured before sending so the end-of-transmit decision below uses the manual flag
             ' as it was when sending began.
@@ -387,7 +387,7 @@ Partial Public Class frmmain
                 Call SetCwMode()
                 Dim CwFreq As Integer
                 Try
-                    CwFreq = Convert.ToInt32(IIf(Tmp = "", "0", Tmp)) + FrequencyShift
+                    CwFreq = Convert.ToInt32(IIf(RadioFrequency = "", "0", RadioFrequency)) + FrequencyShift
                 Catch ex As Exception
                     ChangeEnableValue(cmdSend, True)
                     ManualSend = False
@@ -413,7 +413,7 @@ Partial Public Class frmmain
             If Not SendCodeAsAudio Then
                 Call GetSetMode(True)
                 ' Puts the radio back on the mode and the frequency read before the ID was sent.
-                Call GetSetFrequency(True, Tmp)
+                Call GetSetFrequency(True, RadioFrequency)
             End If
 
             If chkEndOfTx.Checked Or ManualSendSave Then
@@ -427,7 +427,7 @@ Partial Public Class frmmain
         End If
         ' Early Exit Subs above skip this, so a transmit change seen while the radio was
         ' unreachable still triggers on a later poll.
-        f = TxByte
+        PreviousTxByte = TxByte
     End Sub
 
     Private Function SetCivAddress(ByVal command As Byte()) As Byte()

@@ -502,7 +502,7 @@ Partial Public Class frmmain
                 'Yaesu FT,857D only reads current operating frequency, vfo = current
                 If _set = False Then
                     Dim resp = SendAndReadBytes({&H0, &H0, &H0, &H0, &H3}, 5)
-                    Return YaesuBytesTostring(resp, False)
+                    Return YaesuBytesToString(resp, False)
                 Else
                     Dim bytesToSend() As Byte
                     bytesToSend = YaesuStringToBytes(frequency, False)
@@ -515,7 +515,7 @@ Partial Public Class frmmain
                 'get then set
                 If _set = False Then
                     Dim resp = SendAndReadBytes({&H0, &H0, &H0, &H0, &HA}, 5)
-                    Return YaesuBytesTostring(resp, False)
+                    Return YaesuBytesToString(resp, False)
                 Else
                     Dim bytesToSend() As Byte
                     bytesToSend = YaesuStringToBytes(frequency, False)
@@ -525,7 +525,7 @@ Partial Public Class frmmain
                 'Yaesu FT-1000D
                 If _set = False Then
                     Dim resp = SendAndReadBytes({&H0, &H0, &H0, &H0, &HA}, 5)
-                    Return YaesuBytesTostring(resp, True)
+                    Return YaesuBytesToString(resp, True)
                 Else
                     'bytes to send will be Most Significant (MS) First and
                     'String to send will be Least Significant (LS) First
@@ -663,7 +663,7 @@ Partial Public Class frmmain
         End If
     End Function
 
-    Private Function YaesuBytesTostring(ByVal frequency As Byte(), ByVal reversed As Boolean) As String
+    Private Function YaesuBytesToString(ByVal frequency As Byte(), ByVal reversed As Boolean) As String
 
         'This function takes an four byte array and return an string
 
@@ -708,27 +708,27 @@ Partial Public Class frmmain
     End Function
 
     ''' <summary>
-    ''' Expects exactly ten decimal digits. Five digit pairs fill Z(0) to Z(4), and Z(5) is an extra
-    ''' zero because VB array bounds are inclusive. Reversing moves that zero to the front, and
-    ''' copying from index 1 drops it, e.g. "0014070000" gives 00 00 07 14 00. Fewer than ten digits
-    ''' makes the copy throw, and a non-digit makes Byte.Parse throw.
+    ''' Expects exactly ten decimal digits. Five digit pairs fill Packed(0) to Packed(4), and
+    ''' Packed(5) is an extra zero because VB array bounds are inclusive. Reversing moves that zero
+    ''' to the front, and copying from index 1 drops it, e.g. "0014070000" gives 00 00 07 14 00.
+    ''' Fewer than ten digits makes the copy throw, and a non-digit makes Byte.Parse throw.
     ''' </summary>
     Private Function StringToBCD(ByVal str As String) As Byte()
-        Dim X() As Char = str.ToCharArray
-        Dim w As Integer = CInt(X.Length / 2)
-        Dim Z(w) As Byte
+        Dim Digits() As Char = str.ToCharArray
+        Dim PairCount As Integer = CInt(Digits.Length / 2)
+        Dim Packed(PairCount) As Byte
         Dim i As Integer
-        For i = 0 To w - 1
+        For i = 0 To PairCount - 1
             Dim x1, x2 As Byte
-            x1 = Byte.Parse(X(2 * i).ToString) ' first digit
-            x2 = Byte.Parse(X(2 * i + 1).ToString) ' second digit
-            Z(i) = CByte(x1 << 4) Or x2 ' Combine the two digits
+            x1 = Byte.Parse(Digits(2 * i).ToString) ' first digit
+            x2 = Byte.Parse(Digits(2 * i + 1).ToString) ' second digit
+            Packed(i) = CByte(x1 << 4) Or x2 ' Combine the two digits
         Next
-        Array.Reverse(Z) 'so 1 2 3 4 5 becomes 0 1 2 3 4 5
+        Array.Reverse(Packed) 'so 1 2 3 4 5 becomes 0 1 2 3 4 5
         'deletes added zero byte so 0 1 2 3 4 5 becomes 1 2 3 4 5
-        Dim ZZ(4) As Byte
-        Array.Copy(Z, 1, ZZ, 0, 5)
-        Return ZZ
+        Dim Bcd(4) As Byte
+        Array.Copy(Packed, 1, Bcd, 0, 5)
+        Return Bcd
     End Function
 
     Private Sub Clock()

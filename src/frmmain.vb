@@ -99,7 +99,7 @@ Partial Public Class frmmain
     ''' Shared fields like this one hold a single value for the class, seen by every frmmain
     ''' instance and every thread that reads them, not one value per form.
     ''' </summary>
-    Private Shared InteruptPulser As Boolean
+    Private Shared InterruptPulser As Boolean
 
     Private ds As Microsoft.DirectX.DirectSound.Device
     Private dsb As Microsoft.DirectX.DirectSound.SecondaryBuffer
@@ -118,7 +118,7 @@ Partial Public Class frmmain
     ''' <summary>
     ''' The transmit state seen at the previous poll.
     ''' </summary>
-    Private f As Boolean
+    Private PreviousTxByte As Boolean
     Public LicenseGood As Boolean = False
     Public SmallClockShowing As Boolean = False
     Public SoundCardShowing As Boolean = False
