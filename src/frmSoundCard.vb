@@ -128,7 +128,7 @@ Public Class frmSoundCard
                     MasterMuteSourceNumber = .SourceNumber
                     chkMasterMute.Enabled = True
                     ' A nonzero value is muted, as the handler below writes it.
-                    chkMasterMute.Checked = IIf(dwVal <> 0, True, False)
+                    chkMasterMute.Checked = dwVal <> 0
                 Else
                     chkMasterMute.Enabled = False
                 End If
@@ -151,7 +151,7 @@ Public Class frmSoundCard
                         WaveMuteSource = .SourceNumber
                         WaveMuteControlNumber = .ControlNumber
                         dwVal = .GetControlValue(0)
-                        chkWaveMute.Checked = IIf(dwVal = 1, True, False)
+                        chkWaveMute.Checked = dwVal = 1
                         chkWaveMute.Enabled = True
                     Else
                         chkWaveMute.Enabled = False
@@ -181,7 +181,7 @@ Public Class frmSoundCard
                         .GetControlInfo(ControlType, ControlFlags, Dummy, ControlId, Dummy3)
                         'OK found a possible Line In 1
                         'Look for a Control WAV and a Desctination Dest R or Dest L
-                        If .ControlName.ToString.ToUpper.Contains("WAV") Or ControlType = 133 And SourceType = 31 And DestinationId = 53 Then
+                        If .ControlName.ToUpper.Contains("WAV") Or ControlType = 133 And SourceType = 31 And DestinationId = 53 Then
                             WaveVolumeControlNumber = .ControlNumber
                             WaveVolumeDest = .DestNumber
                             WaveVolumeSource = .SourceNumber
@@ -199,7 +199,7 @@ Public Class frmSoundCard
                                     WaveMuteControlNumber = .ControlNumber
                                     chkWaveMute.Enabled = True
                                     dwVal = .GetControlValue(0)
-                                    chkWaveMute.Checked = IIf(dwVal = 1, True, False)
+                                    chkWaveMute.Checked = dwVal = 1
                                     Exit For
                                 End If
                             Next

@@ -75,7 +75,7 @@ Partial Public Class frmmain
         Dim myMixerState As String
         Dim VistaSettings As String
 
-        devname = (GetSetting(MyProductName, "SoundCard", "PlayBack", dc.Item(1).Description))
+        devname = GetSetting(MyProductName, "SoundCard", "PlayBack", dc.Item(1).Description)
 
         ' If no name matches, f finishes at dc.Count. Item(f) then throws below, which drops to
         ' the fallback device.
@@ -86,11 +86,11 @@ Partial Public Class frmmain
         Next f
 
         Try
-            DGuid = New Guid(dc.Item(f).DriverGuid.ToString)
+            DGuid = dc.Item(f).DriverGuid
         Catch Ex As Exception
             MsgBox("Please check sound card audio device." & vbCr & vbCr & "Setting sound device to system default.", MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, MyProductName)
             ' The fallback device is saved, so the next start does not prompt again.
-            DGuid = New Guid(dc.Item(1).DriverGuid.ToString)
+            DGuid = dc.Item(1).DriverGuid
             SaveSetting(MyProductName, "SoundCard", "PlayBack", dc.Item(1).Description)
         End Try
 
@@ -101,7 +101,7 @@ Partial Public Class frmmain
             ds = New Microsoft.DirectX.DirectSound.Device(DGuid)
             ' A cooperative level must be set on the device before a secondary buffer is created
             ' on it.
-            ds.SetCooperativeLevel(CType(Me.Handle.ToInt32, IntPtr), CooperativeLevel.Priority)
+            ds.SetCooperativeLevel(Me.Handle, CooperativeLevel.Priority)
         Catch e As Exception
             MsgBox("Error Creating DirectX Sound Device" & vbCr & vbCr & "Check the Sound Card Device", MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground, Application.ProductName)
             Return False
@@ -150,7 +150,7 @@ Partial Public Class frmmain
         ' originals.
         If My.Computer.Info.OSVersion.Substring(0, 1) = "6" Then
             Vistadll.CloseSoundCard()
-            Vistadll.OpenSoundCard((DGuid.ToString), "", "")
+            Vistadll.OpenSoundCard(DGuid.ToString, "", "")
             VistaSettings = Vistadll.GetVistaSettings()
             Vistadll.SetVistaSoundControls(GetSetting(MyProductName, "SoundCard", "VistaSettings", VistaSettings))
             SaveSetting(MyProductName, "SoundCard", "OriginalVistaSettings", VistaSettings)
@@ -444,7 +444,6 @@ GotMixerControl:
 
     Private Function SendAndReadTo(ByVal data As String, ByVal ReadTo As String) As String
         Dim Response As String
-        Dim I As Integer = 0
         Response = ""
         If Comm.IsOpen = False Then
             Return Response
@@ -468,7 +467,6 @@ GotMixerControl:
     End Sub
 
     Public Function OpenPorts() As Boolean
-        Dim I As Integer
         Dim Msg As String
         Dim PrimaryPort As String
         Dim PortNames() As String
@@ -502,7 +500,7 @@ GotMixerControl:
         End If
         PrimaryPort = GetSetting(MyProductName, "SerialPort", "PrimaryPort", "")
 
-        If (PrimaryPort = "No Comm") And (GetSetting(MyProductName, "SerialPort", "SignalTo", "RTS").ToString.Contains("HRD") = False) Then
+        If (PrimaryPort = "No Comm") And (GetSetting(MyProductName, "SerialPort", "SignalTo", "RTS").Contains("HRD") = False) Then
             ' The timed and end-of-transmission options need a keying port, so they are disabled
             ' when there is none.
             btnEveryTx.Enabled = False
@@ -520,7 +518,7 @@ GotMixerControl:
         Msg = ""
         PrimaryPortNeeded = False
 
-        If GetSetting(MyProductName, "SerialPort", "SignalTo", "RTS").ToString.Contains("HRD") = False Then 'DtrCom port is needed for DTR if selected
+        If GetSetting(MyProductName, "SerialPort", "SignalTo", "RTS").Contains("HRD") = False Then 'DtrCom port is needed for DTR if selected
             ' The primary port is needed. It is also needed below for DTR keying and for the
             ' virtual port pair.
             PrimaryPortNeeded = True

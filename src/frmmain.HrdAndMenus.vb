@@ -16,7 +16,7 @@ Partial Public Class frmmain
 
         Dim signalto As String
 
-        signalto = GetSetting(MyProductName, "SerialPort", "SignalTo", "RTS").ToString
+        signalto = GetSetting(MyProductName, "SerialPort", "SignalTo", "RTS")
 
         If signalto.Contains("RTS") Or signalto.Contains("DTR") Then
             Try
@@ -231,9 +231,7 @@ Partial Public Class frmmain
                 Next
 
                 Dim unicode As New System.Text.UnicodeEncoding
-                Dim RetStr As String
-                RetStr = unicode.GetString(ResponseBytes)
-                Return RetStr
+                Return unicode.GetString(ResponseBytes)
 
             Catch ex As Exception
 
@@ -265,31 +263,28 @@ Partial Public Class frmmain
     Private Function MakeHRD5Command(ByVal command As String) As Byte()
 
         Dim unicode As New System.Text.UnicodeEncoding
-        Dim bytes(unicode.GetByteCount(command)) As Byte
-        bytes = unicode.GetBytes(command)
+        Dim bytes() As Byte = unicode.GetBytes(command)
         Dim byte_location As Integer = 0
 
         Dim RequestLength As Integer = 15 + unicode.GetByteCount(command) + 6
-        Dim toBeConverted As Integer = 0   '4 bytes
         Dim ConvertedByte As Byte()
         Dim RequestBytes(RequestLength) As Byte
 
-        toBeConverted = RequestLength
-        ConvertedByte = BitConverter.GetBytes(toBeConverted)
+        ConvertedByte = BitConverter.GetBytes(RequestLength)
         Array.Copy(ConvertedByte, 0, RequestBytes, 0, 4)
 
-        RequestBytes(4) = CByte(205)
-        RequestBytes(5) = CByte(171)
-        RequestBytes(6) = CByte(52)
-        RequestBytes(7) = CByte(18)
-        RequestBytes(8) = CByte(52)
-        RequestBytes(9) = CByte(18)
-        RequestBytes(10) = CByte(205)
-        RequestBytes(11) = CByte(171)
-        RequestBytes(12) = CByte(0)
-        RequestBytes(13) = CByte(0)
-        RequestBytes(14) = CByte(0)
-        RequestBytes(15) = CByte(0)
+        RequestBytes(4) = 205
+        RequestBytes(5) = 171
+        RequestBytes(6) = 52
+        RequestBytes(7) = 18
+        RequestBytes(8) = 52
+        RequestBytes(9) = 18
+        RequestBytes(10) = 205
+        RequestBytes(11) = 171
+        RequestBytes(12) = 0
+        RequestBytes(13) = 0
+        RequestBytes(14) = 0
+        RequestBytes(15) = 0
 
         Dim i As Integer
         For i = 0 To RequestBytes.Length
@@ -367,7 +362,7 @@ Partial Public Class frmmain
     End Sub
 
     Private Sub lblConnected_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblConnected.TextChanged
-        If (lblConnected.Text.ToString.Contains("No")) And Not (lblConnected.Text.ToString.Contains("Serial")) Then
+        If (lblConnected.Text.Contains("No")) And Not (lblConnected.Text.Contains("Serial")) Then
             lblConnected.ForeColor = Color.Red
         Else
             lblConnected.ForeColor = SystemColors.ControlText

@@ -296,15 +296,15 @@ Partial Public Class frmmain
             ' Whole-minute interval in seconds, e.g. 10 minutes gives 600.
             Return TimeInterval * 60
         Else
-            Dim NextTime As DateTime = DateTime.Now
-            Dim FutureTime As DateTime = NextTime
-            FutureTime = FutureTime.AddMinutes(Convert.ToDouble(10))
-            FutureTime = FutureTime.AddMinutes(Convert.ToInt32(-FutureTime.Minute Mod 10))
+            Dim TimeNow As DateTime = DateTime.Now
+            Dim FutureTime As DateTime = TimeNow
+            FutureTime = FutureTime.AddMinutes(10)
+            FutureTime = FutureTime.AddMinutes(-FutureTime.Minute Mod 10)
             FutureTime = FutureTime.AddSeconds(-FutureTime.Second)
-            Dim ts As TimeSpan = FutureTime - NextTime
+            Dim ts As TimeSpan = FutureTime - TimeNow
             ' Example for OnTens: at 14:37:25.6 the target becomes 14:47:25.6, then 14:40:25.6,
             ' then 14:40:00.6, giving 155 seconds. At exactly 14:40:00 this returns 600, never 0.
-            Return (Convert.ToInt32(ts.Minutes * 60000 + ts.Seconds * 1000) / 1000)
+            Return (ts.Minutes * 60000 + ts.Seconds * 1000) / 1000
         End If
     End Function
 
@@ -418,7 +418,7 @@ Partial Public Class frmmain
 
             If chkEndOfTx.Checked Or ManualSendSave Then
                 Call SetTxRx(False)
-            ElseIf CBool(AutoKeyOption = "OnTime") Then
+            ElseIf AutoKeyOption = "OnTime" Then
                 Call SetTxRx(False)
             End If
             ' Hold-off after an ID so the radio's own transmit change from this send does not
@@ -471,7 +471,7 @@ Partial Public Class frmmain
                     Dim Resp As String = SendAndReceiveHRD(HRDContext + "get button-select " + HRDTxButton, True)
                     ' An empty HRD reply is read as not transmitting instead of making CBool
                     ' throw.
-                    If Resp = "" Then Resp = ("0")
+                    If Resp = "" Then Resp = "0"
                     Return CBool(Resp)
                 Case RadioType.ToUpper.Contains("950") Or RadioType.ToUpper.Contains("2000") Or RadioType.ToUpper.Contains("5000") _
                     Or RadioType.ToUpper.Contains("9000") Or RadioType.Contains("450") Or RadioType.Contains("3000")
@@ -504,13 +504,13 @@ Partial Public Class frmmain
                     End If
                 Case RadioType.ToUpper.Contains("FT-857") Or RadioType.ToUpper.Contains("FT-897")
                     Dim test As Byte() = SendAndReadBytes(New Byte() {&H0, &H0, &H0, &H0, &HF7}, 1)
-                    Return If((test(0) And &H80) <> 0, True, False)
+                    Return (test(0) And &H80) <> 0
                 Case RadioType.ToUpper.Contains("FT-1000")
                     Dim test As Byte() = SendAndReadBytes(New Byte() {&H0, &H0, &H0, &H0, &HFA}, 5)
-                    Return If((test(0) And &H80) <> 0, True, False)
+                    Return (test(0) And &H80) <> 0
                 Case RadioType.ToUpper.Contains("FT-920")
                     Dim test As Byte() = SendAndReadBytes(New Byte() {&H0, &H0, &H0, &H0, &HFA}, 8)
-                    Return If((test(0) And &H80) <> 0, True, False)
+                    Return (test(0) And &H80) <> 0
             End Select
         Catch ex As Exception
             ' Short replies, closed ports and out-of-range Substring calls all land here as not

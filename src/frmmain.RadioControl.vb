@@ -343,7 +343,7 @@ Partial Public Class frmmain
                     If _set = False Then
                         Dim rx = SendAndReadBytes({&H3, &H0, &H0, &H0, &H10}, 28)
                         radioMode = rx(7)
-                        Dim modeCode = Convert.ToInt16(rx(7))
+                        Dim modeCode = rx(7)
                         'get index
                         If modeCode = &H40 Or modeCode = &HC0 Then
                             Return "USB"
@@ -651,10 +651,10 @@ Partial Public Class frmmain
         Dim _s3 As String = frequency.Substring(4, 2)
         Dim _s4 As String = frequency.Substring(6, 2)
         'the argument is base 16 so these will be converted from base 16
-        iByte1 = Convert.ToByte(Convert.ToInt16(_s1, 16))
-        iByte2 = Convert.ToByte(Convert.ToInt16(_s2, 16))
-        iByte3 = Convert.ToByte(Convert.ToInt16(_s3, 16))
-        iByte4 = Convert.ToByte(Convert.ToInt16(_s4, 16))
+        iByte1 = Convert.ToByte(_s1, 16)
+        iByte2 = Convert.ToByte(_s2, 16)
+        iByte3 = Convert.ToByte(_s3, 16)
+        iByte4 = Convert.ToByte(_s4, 16)
         ' Reversed puts the least significant pair first.
         If reversed = True Then
             Return {iByte4, iByte3, iByte2, iByte1} 'reversed order to sent to radio
@@ -737,13 +737,13 @@ Partial Public Class frmmain
             ' second, so stopping can lag by up to a second.
             If isRunning = False Then Exit Do
             'Decrement  time 1 sec each pass, dont go less than 0
-            TimeToId = CType(IIf(TimeToId > 1, TimeToId - 1, 0), Long)
+            TimeToId = IIf(TimeToId > 1, TimeToId - 1, 0)
             ' Integer division splits the seconds for display, e.g. 125 gives minute 2 and second
             ' 5, shown as "Time to Id : 02:05".
-            Dim minute As Integer = CType((TimeToId) \ 60, Integer)
+            Dim minute As Integer = TimeToId \ 60
             ' Seconds past the whole minutes; a negative TimeToId would give a negative remainder
             ' here.
-            Dim second As Integer = Convert.ToInt32(TimeToId) Mod 60
+            Dim second As Integer = TimeToId Mod 60
             'In case check box is checked on first pass, dont like negative
             If second < 0 Then second = 0
 
