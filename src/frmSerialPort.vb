@@ -86,12 +86,12 @@ Public Class frmSerialPort
 
         If cmbSignalTo.SelectedItem.ToString.Contains("Other") Then
             txtCivAddress.Enabled = True
-            txtCivAddress.Text = GetSetting(MyAppName, "SerialPort", "OtherCivAddress", "0")
+            txtCivAddress.Text = GetSetting(MyAppName, Section, "OtherCivAddress", "0")
         End If
 
         Me.UsbAudioEnable()
 
-        chkIcomUsb.Checked = GetSetting(MyAppName, "SerialPort", "UsbAudio", False)
+        chkIcomUsb.Checked = GetSetting(MyAppName, Section, "UsbAudio", False)
 
         cmbSignalFrom.SelectedItem = GetSetting(MyAppName, Section, "SignalFrom", "CTS")
         ' cmbPollingTime handles SelectedIndexChanged, so this assignment already pushes the value
@@ -100,7 +100,7 @@ Public Class frmSerialPort
         cmbInterfacePower.SelectedItem = GetSetting(MyAppName, Section, "InterfacePower", "None")
 
         ' The saved text "True" or "False" is converted to Boolean.
-        If GetSetting(MyAppName, "SerialPort", "UseAudioCode", True) Then
+        If GetSetting(MyAppName, Section, "UseAudioCode", True) Then
             btnAudio.Checked = True
             pnlDtr.Enabled = False
         Else
@@ -108,24 +108,24 @@ Public Class frmSerialPort
             pnlDtr.Enabled = True
         End If
 
-        chkUseSamePort.Checked = GetSetting(MyAppName, "SerialPort", "UseSamePort", True)
-        cmbDtrPort.SelectedItem = GetSetting(MyAppName, "SerialPort", "DTRPort", DefaultPort)
+        chkUseSamePort.Checked = GetSetting(MyAppName, Section, "UseSamePort", True)
+        cmbDtrPort.SelectedItem = GetSetting(MyAppName, Section, "DTRPort", DefaultPort)
 
-        chkRtsOnCts.Checked = GetSetting(MyAppName, "SerialPort", "AlwaysRaiseRTS", False)
-        chkRtsOnId.Checked = GetSetting(MyAppName, "SerialPort", "RtsOnId", False)
+        chkRtsOnCts.Checked = GetSetting(MyAppName, Section, "AlwaysRaiseRTS", False)
+        chkRtsOnId.Checked = GetSetting(MyAppName, Section, "RtsOnId", False)
 
-        cmbCatPort.SelectedItem = GetSetting(MyAppName, "SerialPort", "CatPort", DefaultPort)
+        cmbCatPort.SelectedItem = GetSetting(MyAppName, Section, "CatPort", DefaultPort)
         ' chkUseCatPort reacts to Click only, so setting Checked here does not open CatComm.
-        chkUseCatPort.Checked = GetSetting(MyAppName, "SerialPort", "UseCatPort", False)
+        chkUseCatPort.Checked = GetSetting(MyAppName, Section, "UseCatPort", False)
         pnlVirtualPorts.Enabled = chkUseCatPort.Checked
         pnlCatPoll.Enabled = chkUseCatPort.Checked
 
-        chkOffset.Checked = GetSetting(MyAppName, "SerialPort", "CwShift", False)
+        chkOffset.Checked = GetSetting(MyAppName, Section, "CwShift", False)
 
-        chkReverseOffset.Checked = GetSetting(MyAppName, "SerialPort", "ReverseShift", False)
+        chkReverseOffset.Checked = GetSetting(MyAppName, Section, "ReverseShift", False)
 
-        cmbCatPollTime.SelectedItem = GetSetting(MyAppName, "SerialPort", "CatPollingTime", "75")
-        chkDisableCatTx.Checked = GetSetting(MyAppName, "SerialPort", "DisableCatTx", False)
+        cmbCatPollTime.SelectedItem = GetSetting(MyAppName, Section, "CatPollingTime", "75")
+        chkDisableCatTx.Checked = GetSetting(MyAppName, Section, "DisableCatTx", False)
 
 
         SetControls()
@@ -264,18 +264,18 @@ Public Class frmSerialPort
         Try
             ' PrimaryPort is saved before CheckConflicts runs, because CheckConflicts reads the
             ' saved value rather than the combo.
-            SaveSetting(MyAppName, "SerialPort", "PrimaryPort", cmbSerialPort.SelectedItem)
+            SaveSetting(MyAppName, Section, "PrimaryPort", cmbSerialPort.SelectedItem)
             frmmain.PortName = cmbSerialPort.SelectedItem
-            SaveSetting(MyAppName, "SerialPort", "cmbSignalFrom", cmbSignalFrom.SelectedItem)
+            SaveSetting(MyAppName, Section, "cmbSignalFrom", cmbSignalFrom.SelectedItem)
             frmmain.SignalFrom = cmbSignalFrom.SelectedItem
-            SaveSetting(MyAppName, "SerialPort", "cmbBaudRate", cmbBaudRate.SelectedItem)
-            SaveSetting(MyAppName, "SerialPort", "cmbStopBits", cmbStopBits.SelectedItem)
+            SaveSetting(MyAppName, Section, "cmbBaudRate", cmbBaudRate.SelectedItem)
+            SaveSetting(MyAppName, Section, "cmbStopBits", cmbStopBits.SelectedItem)
             ' Parity and Handshake are stored by index, the other combos by text. The
             ' DropDownClosed handler below follows the same rule.
-            SaveSetting(MyAppName, "SerialPort", "cmbParity", cmbParity.SelectedIndex)
-            SaveSetting(MyAppName, "SerialPort", "cmbFlow", cmbFlow.SelectedIndex)
-            SaveSetting(MyAppName, "SerialPort", "cmbDataBits", cmbDataBits.SelectedItem)
-            SaveSetting(MyAppName, "SerialPort", "CivAddr", txtCivAddress.Text)
+            SaveSetting(MyAppName, Section, "cmbParity", cmbParity.SelectedIndex)
+            SaveSetting(MyAppName, Section, "cmbFlow", cmbFlow.SelectedIndex)
+            SaveSetting(MyAppName, Section, "cmbDataBits", cmbDataBits.SelectedItem)
+            SaveSetting(MyAppName, Section, "CivAddr", txtCivAddress.Text)
             ' Two hex digits at most (MaxLength 2). For example, "7C" gives 124.
             If txtCivAddress.Text <> "" Then
                 frmmain.CIVAddress = Convert.ToByte(txtCivAddress.Text, 16)
@@ -386,7 +386,7 @@ Public Class frmSerialPort
         ' When the DTR pin is shared, the DTR port follows the primary port.
         If chkUseSamePort.Checked Then
             cmbDtrPort.SelectedItem = cmbSerialPort.SelectedItem
-            SaveSetting(MyAppName, "SerialPort", "DTRPort", cmbSerialPort.SelectedItem)
+            SaveSetting(MyAppName, Section, "DTRPort", cmbSerialPort.SelectedItem)
         End If
 
     End Sub
@@ -476,7 +476,7 @@ Public Class frmSerialPort
             End If
         End If
 
-        SaveSetting(MyAppName, "SerialPort", "UseAudioCode", frmmain.SendCodeAsAudio)
+        SaveSetting(MyAppName, Section, "UseAudioCode", frmmain.SendCodeAsAudio)
         CheckConflicts()
         frmmain.DisableControls()
     End Sub
@@ -485,7 +485,7 @@ Public Class frmSerialPort
 
         CheckConflicts()
 
-        SaveSetting(MyAppName, "SerialPort", "UseSamePort", chkUseSamePort.Checked)
+        SaveSetting(MyAppName, Section, "UseSamePort", chkUseSamePort.Checked)
 
         If chkUseSamePort.Checked Then
             lblDtrPort.Enabled = False
@@ -494,7 +494,7 @@ Public Class frmSerialPort
 
             lblDtrPort.Enabled = True
             cmbDtrPort.Enabled = True
-            SaveSetting(MyAppName, "SerialPort", "DTRPort", cmbDtrPort.SelectedItem)
+            SaveSetting(MyAppName, Section, "DTRPort", cmbDtrPort.SelectedItem)
 
         End If
 
@@ -515,7 +515,7 @@ Public Class frmSerialPort
         End If
 
 
-        SaveSetting(MyAppName, "SerialPort", "DTRPort", cmbDtrPort.SelectedItem)
+        SaveSetting(MyAppName, Section, "DTRPort", cmbDtrPort.SelectedItem)
 
     End Sub
 
@@ -523,7 +523,7 @@ Public Class frmSerialPort
 
         CheckConflicts()
 
-        SaveSetting(MyAppName, "SerialPort", "RtsOnId", chkRtsOnId.Checked)
+        SaveSetting(MyAppName, Section, "RtsOnId", chkRtsOnId.Checked)
 
         frmmain.RTSOnId = chkRtsOnId.Checked
 
@@ -533,7 +533,7 @@ Public Class frmSerialPort
 
         CheckConflicts()
 
-        SaveSetting(MyAppName, "SerialPort", "AlwaysRaiseRTS", (chkRtsOnCts.Checked))
+        SaveSetting(MyAppName, Section, "AlwaysRaiseRTS", (chkRtsOnCts.Checked))
 
         frmmain.AlwaysRaiseRTS = (chkRtsOnCts.Checked)
 
@@ -550,7 +550,7 @@ Public Class frmSerialPort
 
         ' With "No Comm" only the Raise RTS options are checked. The line rules below do not
         ' apply.
-        If GetSetting(Me.ProductName, "SerialPort", "PrimaryPort", "") = "No Comm" Then
+        If GetSetting(Me.ProductName, Section, "PrimaryPort", "") = "No Comm" Then
             If chkRtsOnCts.Checked Or chkRtsOnId.Checked Then
                 MsgBox("Can't use Raise RTS on CTS or Raise RTS on Id with No Comm selected as Primary Serial Port", MsgBoxStyle.Information, MyAppName)
                 Return True
@@ -647,7 +647,7 @@ Public Class frmSerialPort
 
     Private Sub chkUseCatPort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkUseCatPort.Click
 
-        SaveSetting(MyAppName, "SerialPort", "UseCatPort", chkUseCatPort.Checked)
+        SaveSetting(MyAppName, Section, "UseCatPort", chkUseCatPort.Checked)
 
 
         If chkUseCatPort.Checked Then
@@ -708,7 +708,7 @@ Public Class frmSerialPort
             FindPairedPort()
             ' CatPort is saved only after the port opens and pairing is attempted without an
             ' exception.
-            SaveSetting(MyAppName, "SerialPort", "CatPort", cmbCatPort.SelectedItem)
+            SaveSetting(MyAppName, Section, "CatPort", cmbCatPort.SelectedItem)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, MyAppName)
             lblOtherSidePort.Text = "Unable to find Virtual Port Pair for " & frmmain.CatComm.PortName
@@ -769,7 +769,7 @@ Public Class frmSerialPort
 
     Private Sub chkOffset_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkOffset.CheckedChanged
 
-        SaveSetting(MyAppName, "SerialPort", "CwShift", sender.checked)
+        SaveSetting(MyAppName, Section, "CwShift", sender.checked)
         frmmain.CwShift = sender.checked
 
         ' With the radio's own CW shift on, the reverse-shift option is locked.
@@ -783,21 +783,21 @@ Public Class frmSerialPort
 
     Private Sub chkReverseOffset_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkReverseOffset.CheckedChanged
 
-        SaveSetting(MyAppName, "SerialPort", "ReverseShift", sender.checked)
+        SaveSetting(MyAppName, Section, "ReverseShift", sender.checked)
         frmmain.ReverseCwShift = sender.checked
 
     End Sub
 
     Private Sub chkIcomUsb_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkIcomUsb.CheckedChanged
 
-        SaveSetting(MyAppName, "SerialPort", "UsbAudio", chkIcomUsb.Checked)
+        SaveSetting(MyAppName, Section, "UsbAudio", chkIcomUsb.Checked)
         frmmain.UseUsbAudio = chkIcomUsb.Checked
 
     End Sub
 
     Private Sub cmbCatPollTime_DropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCatPollTime.DropDownClosed
 
-        SaveSetting(MyAppName, "SerialPort", "CatPollingTime", cmbCatPollTime.SelectedItem)
+        SaveSetting(MyAppName, Section, "CatPollingTime", cmbCatPollTime.SelectedItem)
         frmmain.CatPollingTime = Convert.ToInt32(cmbCatPollTime.SelectedItem)
 
     End Sub
@@ -813,7 +813,7 @@ Public Class frmSerialPort
   
     Private Sub chkDisableCatTx_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDisableCatTx.CheckedChanged
 
-        SaveSetting(MyAppName, "SerialPort", "DisableCatTx", chkDisableCatTx.Checked)
+        SaveSetting(MyAppName, Section, "DisableCatTx", chkDisableCatTx.Checked)
         frmmain.DisableCatTx = chkDisableCatTx.Checked
 
     End Sub
