@@ -13,16 +13,16 @@ Module Vistadll
     Declare Function OpenSoundCard Lib "RenriRexSound.dll" (ByVal Guid As String, ByVal MicGuid As String, ByVal LineGuid As String) As Int32
     Declare Function CloseSoundCard Lib "RenriRexSound.dll" () As Int32
     Declare Function SetMasterVolume Lib "RenriRexSound.dll" (ByVal volume As Int32, ByRef error1 As Int32) As Int32
-    Declare Function GetMasterVolume Lib "RenriRexSound.dll" (ByRef error11 As Int32) As Int32
-    Declare Function GetMasterMute Lib "RenriRexSound.dll" (ByRef error11 As Int32) As Boolean
-    Declare Function SetMasterMute Lib "RenriRexSound.dll" (ByVal mute As Boolean, ByRef error11 As Int32) As Int32
-    Declare Function SetLinePlayBack Lib "RenriRexSound.dll" (ByVal volume As Int32, ByRef error11 As Int32) As Int32
-    Declare Function GetLinePlayBack Lib "RenriRexSound.dll" (ByRef error11 As Int32) As Int32
-    Declare Function SetLinePlayBackMute Lib "RenriRexSound.dll" (ByVal mute As Boolean, ByRef error11 As Int32) As Int32
-    Declare Function GetLinePlayBackMute Lib "RenriRexSound.dll" (ByRef error11 As Int32) As Boolean
-    Declare Function SetMicPlayBack Lib "RenriRexSound.dll" (ByVal volume As Int32, ByRef error11 As Int32) As Int32
-    Declare Function GetMicPlayBack Lib "RenriRexSound.dll" (ByRef error11 As Int32) As Int32
-    Declare Function SetMicPlayBackMute Lib "RenriRexSound.dll" (ByVal mute As Boolean, ByRef error11 As Int32) As Int32
+    Declare Function GetMasterVolume Lib "RenriRexSound.dll" (ByRef error1 As Int32) As Int32
+    Declare Function GetMasterMute Lib "RenriRexSound.dll" (ByRef error1 As Int32) As Boolean
+    Declare Function SetMasterMute Lib "RenriRexSound.dll" (ByVal mute As Boolean, ByRef error1 As Int32) As Int32
+    Declare Function SetLinePlayBack Lib "RenriRexSound.dll" (ByVal volume As Int32, ByRef error1 As Int32) As Int32
+    Declare Function GetLinePlayBack Lib "RenriRexSound.dll" (ByRef error1 As Int32) As Int32
+    Declare Function SetLinePlayBackMute Lib "RenriRexSound.dll" (ByVal mute As Boolean, ByRef error1 As Int32) As Int32
+    Declare Function GetLinePlayBackMute Lib "RenriRexSound.dll" (ByRef error1 As Int32) As Boolean
+    Declare Function SetMicPlayBack Lib "RenriRexSound.dll" (ByVal volume As Int32, ByRef error1 As Int32) As Int32
+    Declare Function GetMicPlayBack Lib "RenriRexSound.dll" (ByRef error1 As Int32) As Int32
+    Declare Function SetMicPlayBackMute Lib "RenriRexSound.dll" (ByVal mute As Boolean, ByRef error1 As Int32) As Int32
     Declare Function GetMicPlayBackMute Lib "RenriRexSound.dll" (ByRef error1 As Int32) As Boolean
     Declare Function SetMicBoost Lib "RenriRexSound.dll" (ByVal mute As Int32, ByRef error1 As Int32) As Int32
     Declare Function GetMicBoost Lib "RenriRexSound.dll" (ByRef error1 As Int32) As Boolean

@@ -2,10 +2,10 @@ Module Windows
     ''' <summary>
     ''' Stored per form name, so two forms with the same Name share one entry.
     ''' </summary>
-    Public Sub SaveWindowPos(ByVal Name As Form)
-        'Saves screen location of form Name
-        SaveSetting(Application.ProductName, "Windows", Name.Name & " Left", Name.Left)
-        SaveSetting(Application.ProductName, "Windows", Name.Name & " Top", Name.Top)
+    Public Sub SaveWindowPos(ByVal frmName As Form)
+        'Saves screen location of form frmName
+        SaveSetting(Application.ProductName, "Windows", frmName.Name & " Left", frmName.Left)
+        SaveSetting(Application.ProductName, "Windows", frmName.Name & " Top", frmName.Top)
     End Sub
     Public Sub GetWindowPos(ByVal frmName As Form)
         Dim X As String
