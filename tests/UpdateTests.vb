@@ -44,11 +44,8 @@ Public Class UpdateTests
             Try
                 Dim Program As Process = Screen.StartProgram()
                 Screen.ClickButton("Continue")
-                ' Help, then Check for Updates..., at their places in the main window.
-                Dim Main As String = Screen.FindWindow("Evaluation Copy")
-                Screen.Click(Main, 160, 15)
-                Thread.Sleep(1000)
-                Screen.Click(Main, 248, 113)
+                ' Help, then Check for Updates....
+                Screen.ClickMenu(160, 248, 113)
                 Screen.ClickButton("Yes")
                 ' The stand-in setup program is no program that Mono starts: its message, then the program goes on.
                 Screen.ClickButton("OK")
